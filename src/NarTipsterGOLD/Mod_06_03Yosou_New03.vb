@@ -11,7 +11,7 @@ Module Mod_06_03Yosou_New03
     ''' the CONDI floor, each ability step reads the one before it, and U_kankaku must be filled
     ''' before the rest correction.
     ''' </summary>
-    Public Sub subYosouNew03()
+    Public Sub subYosouNew04()
 
         ' sibaDaHosei is taken off figures from the other surface; miniSisuu is the drop below the
         ' simple average at which CONDI figures are floored.

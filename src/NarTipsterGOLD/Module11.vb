@@ -1093,7 +1093,7 @@ ErrorHandler:
 
     End Sub
 
-    Public Sub cal_lngOrigin()
+    Public Sub cal_lngOriginNew()
 
         'lngMaxRirekiは既に決定されている
 
@@ -1174,6 +1174,26 @@ ErrorHandler:
 
         On Error GoTo 0
         MsgBox("Error-modAC-2")
+    End Sub
+
+    ''' <summary>
+    ''' Centres the distance graph: lngOriginKyori is the mean distance of the field's races within
+    ''' tarKikan days, to the nearest 100 m, less 1500. With no such race it stays 0.
+    ''' </summary>
+    Public Sub cal_lngOriginKyori()
+        Dim sum As Long
+        Dim cnt As Long
+
+        lngOriginKyori = 0
+        For U_no = 1 To R_tousuu
+            For Count As Integer = 1 To lngMaxRireki
+                If U_kyori(U_no, Count) > 0 And U_date(U_no, Count) > R_date.AddDays(tarKikan * -1) Then
+                    sum = sum + U_kyori(U_no, Count)
+                    cnt = cnt + 1
+                End If
+            Next
+        Next
+        If cnt > 0 Then lngOriginKyori = CLng(Math.Round(sum / cnt / 100)) * 100 - 1500
     End Sub
 
 

@@ -137,7 +137,7 @@ Module Module22
         table.DefaultVerticalAlignment = Element.ALIGN_MIDDLE
         table.Padding = 3
         table.Spacing = 0
-        table.BorderColor = New Color(0, 0, 0)
+        table.BorderColor = New BaseColor(0, 0, 0)
 
         Dim cell As Cell
         cell = New Cell(New Phrase("title", font)) 'セルの追加

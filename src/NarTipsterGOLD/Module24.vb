@@ -53,7 +53,7 @@ Module Module24
         table3.DefaultVerticalAlignment = Element.ALIGN_MIDDLE 'テキスト垂直方向中央揃え
         table3.Padding = 3 'セル内余白
         table3.Spacing = 0 'セル間隔
-        table3.BorderColor = New Color(0, 0, 0) '枠線の色
+        table3.BorderColor = New BaseColor(0, 0, 0) '枠線の色
         'セルを作成
         Dim cell3 As New Cell(New Phrase("title", fontTitle))
         ' GrayFill runs from 0 (black) to 1 (white), so the title label is lighter than its 0.6

@@ -18,7 +18,7 @@ Module Module26
     End Sub
 
     Private Sub OddsReadWide()
-        Dim I, j, k As Long
+        Dim I, j, k As Integer
         Dim strURL As String
 
         ' The error trap is armed only when booKanri is True. Otherwise a runtime error goes up to
@@ -172,7 +172,7 @@ ErrorHandle:
     End Sub
 
     Private Sub OddsReadUmatan()
-        Dim I, j, k As Long
+        Dim I, j, k As Integer
         Dim strURL As String
 
         OddsReadTan()
@@ -308,7 +308,7 @@ ErrorHandle:
 
 
     Private Sub OddsReadUmaRen()
-        Dim I, j, k As Long
+        Dim I, j, k As Integer
         Dim strURL As String
 
         If booKanri = True Then On Error GoTo ErrorHandle
@@ -447,7 +447,7 @@ ErrorHandle:
     ''' mark, name and both odds.
     ''' </summary>
     Private Sub OddsReadTan()
-        Dim I, j As Long
+        Dim I, j As Integer
         Dim strURL As String
 
         If booKanri = True Then On Error GoTo ErrorHandle

@@ -107,16 +107,16 @@ Module Module32
                 frm04Seiseki.GridView_kakuninn(1, Count).Value = zyo
                 ' The race string converts to a number, so race "05" marks column 6, which is the
                 ' 5R column.
-                frm04Seiseki.GridView_kakuninn(Denban + 1, Count).Value = "○"
+                frm04Seiseki.GridView_kakuninn(CInt(Denban) + 1, Count).Value = "○"
 
             Else
                 If zyo <> zyo_pre Then
                     frm04Seiseki.GridView_kakuninn(1, Count).Value = zyo
                     frm04Seiseki.GridView_kakuninn(0, Count).Value = tarDate
-                    frm04Seiseki.GridView_kakuninn(Denban + 1, Count).Value = "○"
+                    frm04Seiseki.GridView_kakuninn(CInt(Denban) + 1, Count).Value = "○"
                 Else
                     If Denban_Pre <> Denban Then
-                        frm04Seiseki.GridView_kakuninn(Denban + 1, Count).Value = "○"
+                        frm04Seiseki.GridView_kakuninn(CInt(Denban) + 1, Count).Value = "○"
                     End If
                 End If
             End If

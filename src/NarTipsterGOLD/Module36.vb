@@ -33,7 +33,7 @@ Module Module36
     ''' Computes each runner's figures, then fitness, final figures, rankings and marks, and fills
     ''' the check grid in admin mode.
     ''' </summary>
-    Public Sub subYosouNew()
+    Public Sub subYosouNew02()
         For tarNo = 1 To R_tousuu
             frm00Main.StatusLabel1.Text = "予想中・・・" & tarNo
             frm00Main.Refresh()

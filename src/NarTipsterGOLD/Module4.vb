@@ -236,10 +236,10 @@ E_catch:
                         MaxCount += 1
                         .gridHonzitu.Item(0, MaxCount - 1).Value = Kaisai(1, i)
                         .gridHonzitu.Item(0, MaxCount - 1).Style.BackColor = Color.LightBlue
-                        .gridHonzitu.Item(0, MaxCount - 1).Style.Font = New Font(frm01Kaisai.gridHonzitu.Font, FontStyle.Bold)
+                        .gridHonzitu.Item(0, MaxCount - 1).Style.Font = New System.Drawing.Font(frm01Kaisai.gridHonzitu.Font, FontStyle.Bold)
                         For j = 1 To stdHimoku
                             .gridHonzitu.Item(j, MaxCount - 1).Value = j & "R"
-                            .gridHonzitu.Item(j, MaxCount - 1).Style.Font = New Font(frm01Kaisai.gridHonzitu.Font, FontStyle.Underline)
+                            .gridHonzitu.Item(j, MaxCount - 1).Style.Font = New System.Drawing.Font(frm01Kaisai.gridHonzitu.Font, FontStyle.Underline)
                             .gridHonzitu.Item(j, MaxCount - 1).Style.ForeColor = Color.Blue
                         Next j
                     End If
@@ -299,10 +299,10 @@ E_catch:
                         MaxCount += 1
                         .gridYokuzitu.Item(0, MaxCount - 1).Value = Kaisai(1, i)
                         .gridYokuzitu.Item(0, MaxCount - 1).Style.BackColor = Color.LightBlue
-                        .gridYokuzitu.Item(0, MaxCount - 1).Style.Font = New Font(frm01Kaisai.gridYokuzitu.Font, FontStyle.Bold)
+                        .gridYokuzitu.Item(0, MaxCount - 1).Style.Font = New System.Drawing.Font(frm01Kaisai.gridYokuzitu.Font, FontStyle.Bold)
                         For j = 1 To stdHimoku
                             .gridYokuzitu.Item(j, MaxCount - 1).Value = j & "R"
-                            .gridYokuzitu.Item(j, MaxCount - 1).Style.Font = New Font(frm01Kaisai.gridYokuzitu.Font, FontStyle.Underline)
+                            .gridYokuzitu.Item(j, MaxCount - 1).Style.Font = New System.Drawing.Font(frm01Kaisai.gridYokuzitu.Font, FontStyle.Underline)
                             .gridYokuzitu.Item(j, MaxCount - 1).Style.ForeColor = Color.Blue
                         Next j
                     End If

@@ -432,7 +432,7 @@ Module Module7
             intStartBac = InStr(intStartBac, strHtml, "horseNum")
             '文字列で検索
 
-            intStartBac = InStr(intStartBac + 8, strHtml, k)
+            intStartBac = InStr(intStartBac + 8, strHtml, CStr(k))
 
             ' A failed search returns 0 and fails this test. That runner's fields then keep their
             ' previous values, and only U_no02 is set.

@@ -1162,7 +1162,7 @@ Namespace NarTipsterGOLD
             pdfTable.DefaultVerticalAlignment = Element.ALIGN_MIDDLE
             pdfTable.Padding = 3.0F
             pdfTable.Spacing = 0.0F
-            pdfTable.BorderColor = New iTextSharp.text.Color(0, 0, 0)
+            pdfTable.BorderColor = New iTextSharp.text.BaseColor(0, 0, 0)
 
             ' 一段
             Dim tblCell As Cell = New Cell(New Phrase("title", saxFont))

@@ -293,8 +293,9 @@ Partial Public Class frm00Main
     Private Sub HScrollBar1_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HScrollBar1.ValueChanged
 
         ' Values above -9 leave the graph unchanged. From -9 down the offset is (value + 9) * 30:
-        ' -9 gives 0 and -12 gives -90.
-        If HScrollBar1.Value > -9 Then
+        ' -9 gives 0 and -12 gives -90. Mono already moves the value to -9 while the form is
+        ' built, before there is a graph to draw.
+        If HScrollBar1.Value > -9 Or Not Created Then
         Else
             GraphShift = (HScrollBar1.Value + 9) * 30
             Call drawGraph(nowUno)

@@ -1,7 +1,7 @@
 Option Explicit On
 Option Strict On
 Option Compare Text
-Namespace WindowsApplication1
+Namespace NarTipsterGOLD
 Module Module1
     Public Sub ReadWebBrowser(ByVal tarUrl As String)
         frm05WebBrowser.WebBrowser1.Navigate(tarUrl)
@@ -41,12 +41,22 @@ Module Module1
         On Error GoTo er01
         wc = New System.Net.WebClient
         wc.Encoding = System.Text.Encoding.GetEncoding("UTF-8")
-        strWrk = wc.DownloadString(sUrl)
+        strWrk = wc.DownloadString(F_siteUrl(sUrl))
         FunWebRead = strWrk
         wc.Dispose()
         Exit Function
 er01:
         FunWebRead = "err"
+    End Function
+
+    ''' <summary>
+    ''' The one place that the site setting is read: with NAR_SITE unset, the URL itself; set (for
+    ''' example http://127.0.0.1:8089/), scheme://host/path?query is fetched as NAR_SITE & host/path?query.
+    ''' </summary>
+    Public Function F_siteUrl(ByVal sUrl As String) As String
+        Dim site As String = Environment.GetEnvironmentVariable("NAR_SITE")
+        If String.IsNullOrEmpty(site) Then Return sUrl
+        Return site & Mid(sUrl, InStr(sUrl, "://") + 3)
     End Function
 
     Private Sub subHtmlChange()

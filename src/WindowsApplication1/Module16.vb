@@ -1,7 +1,7 @@
 Option Compare Text
 Imports System.Net
 
-Namespace WindowsApplication1
+Namespace NarTipsterGOLD
 Module Module16
 
     Private downloadClient As WebClient = Nothing
@@ -61,7 +61,7 @@ Module Module16
     Public Sub RaseResultFile()
         '過去レース成績ファイルダウンロード
         Dim strSaveto As String = F_appPath() & "\RaceResult.dat"
-        Dim uri As New Uri("http://racedata.example/nar/RaceResult.dat")
+        Dim uri As New Uri(F_siteUrl("http://racedata.example/nar/RaceResult.dat"))
 
         If downloadClient Is Nothing Then
             downloadClient = New WebClient()
@@ -105,7 +105,7 @@ Module Module16
         frm00Main.StatusLabel1.Text = "過去レース結果ファイルをダウンロードしています、しばらくお待ち下さい・・・"
         Try
             downFile.DownloadFile( _
-                "http://racedata.example/nar/RaceResult.dat", _
+                F_siteUrl("http://racedata.example/nar/RaceResult.dat"), _
                 F_appPath() & "\RaceResult.dat")
             downFile.Dispose()
             booKako = True

@@ -2,7 +2,7 @@ Option Compare Text
 Imports System.IO
 Imports System.Data.OleDb
 
-Namespace WindowsApplication1
+Namespace NarTipsterGOLD
 Module Module17
 
     Public Sub subMakeFile()

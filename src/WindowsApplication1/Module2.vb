@@ -1,5 +1,5 @@
 Option Strict On
-Namespace WindowsApplication1
+Namespace NarTipsterGOLD
 ''' <summary>
 ''' Module-wide state shared by every form; setRedim must run before the per-runner arrays are read.
 ''' </summary>
@@ -55,7 +55,7 @@ Module Module2
     Public U_rno(,) As Integer
     Public U_rname(,) As String
     Public U_name() As String
-    Public U_KettoNum(,) As String
+    Public U_KettoNum() As String
     Public U_seirei() As String
     Public U_chichi() As String
     Public U_haha() As String
@@ -133,6 +133,72 @@ Module Module2
     Public OddsUmaTan(,) As Single
     Public OddsWide(,) As String
     Public nowUno As Integer
+    ''' <summary>
+    ''' Field size that setRedim gives the race readers: enough for 16 runners and the search that
+    ''' runs one past them.
+    ''' </summary>
+    Public Const LEVEL_01_MAX As Integer = 18
+    Public booAppPath As Boolean
+    Public booGraphTouzitu As Boolean
+    Public booInsta As Boolean
+    Public booKikanZyunkai As Boolean
+    Public booTwitter As Boolean
+    Public dbCon04 As New ADODB.Connection
+    Public strNarBaseFileName As String = F_appPath() & "\narbase.dat"
+    Public strRaceResultFileName As String = F_appPath() & "\RaceResult.dat"
+    Public strIniRegName As String = "HKEY_CURRENT_USER\Software\NarTipsterGOLD"
+    Public iniFrmWidth As Integer
+    Public iniFrmHeight As Integer
+    Public iniTabNo As Integer
+    Public sngJraSisuuHosei As Single
+    Public R_stime As Date
+    Public R_syougai As String
+    Public R_zyoCode As String
+    Public R_zyoJRA As Boolean
+    Public U_code(,) As String
+    Public U_ziko(,) As String
+    Public U_zyoCode(,) As String
+    Public lngOriginKyori As Long
+    Public anaTenkai As String
+    Public tekiseiGridColum As Integer
+    Public strAllComent As String
+    Public strGraphClick(2) As String
+    Public tukaSum As Integer
+    Public tukaCount As Integer
+    Public yasumiHosei(3) As Single
+    Public Odds3renTan(,,) As Single
+    Public OddsTanSuitei() As Single
+    Public ZyuniNew(,) As Single
+    Public sirusiNew() As String
+    Public hensaChiRank() As String
+    Public userSirusi() As String
+    Public userTekisei(,) As Integer
+    Public zyuniHensaChi() As Integer
+    Public kin5ZyuniAve() As Integer
+    Public kin5ZyuniMax() As Integer
+    Public tenkaiAgariZyuni() As Integer
+    Public tenkaiSenkouZyuni() As Integer
+    Public allNouryoku(), ana3cyakuRitu(), anaAll(), anaAllKin5Sum(), anaAllKinryoCor(), anaAllYasmiCor(),
+        anaHensaChi(), anaKin5Sum(), anaNenSum(), anaRentaiRitu(), anaSisuu01(), anaSisuu03(), anaSisuuLast(),
+        anaWinRitu(), kinryoHoseiNouryoku(), tekiseiBaba(), tekiseiKankaku(), tekiseiKisyu(), tekiseiKyoriEnTan(),
+        tekiseiNouryoku(), tekiseiSougou(), tekiseiTaizyu(), tekiseiTenkai(), tekiseiWaku(), tekiseiZyo(),
+        tenkaiAgariAve(), tenkaiSenkouAve(), yasumiHoseiNouryoku() As Single
+    ''' <summary>
+    ''' Indexed (runner, 0 to 1): slot 0 the figure, slot 1 how many races it stands on.
+    ''' </summary>
+    Public anaAllKin5CorAve(,), anaAllKin5CorMax(,), anaAllKin5SimpleAve(,), anaAllKin5SimpleMax(,),
+        anaKin5CorAve(,), anaKin5CorMax(,), anaKin5SimpleAve(,), anaKin5SimpleMax(,), anaNenCorAve(,),
+        anaNenCorMax(,), anaNenSimpleAve(,), anaNenSimpleMax(,), corSisuu(,), spMaxKikan(,), kin5Ave(,),
+        kin5Max(,), kin5Nouryoku(,), kin5SimpleAve(,), kin5SimpleMax(,), kin5Condi000Ave(,), kin5Condi000Max(,),
+        kin5Condi100Ave(,), kin5Condi100Max(,), kin5Condi200Ave(,), kin5Condi200Max(,), nenNouryoku(,),
+        nenSimpleAve(,), nenSimpleMax(,), nenCondi000Ave(,), nenCondi000Max(,), nenCondi100Ave(,),
+        nenCondi100Max(,), nenCondi200Ave(,), nenCondi200Max(,) As Single
+    ''' <summary>
+    ''' anaTopAve and anaTopShare: (runner, 1 to 5); tekiseiBabaAll: (runner, track 1 to 4);
+    ''' tekiseiTaizyuAll: (runner, 1 to 3); nenCondiAve and nenCondiMax: (runner, 0 to 1, class 0 to 2).
+    ''' </summary>
+    Public anaTopAve(,), anaTopShare(,), tekiseiBabaAll(,), tekiseiTaizyuAll(,) As Single
+    Public nenCondiAve(,,), nenCondiMax(,,) As Single
     '＜############専用関数##########＞
     Public Sub setRedim(ByVal Tousuu As Integer, ByVal Rireki As Integer)
         ' Resets the runner counters as well as the arrays, so calling this starts a fresh race.
@@ -210,6 +276,31 @@ Module Module2
         ReDim OddsUmaRen(Tousuu, Tousuu)
         ReDim OddsUmaTan(Tousuu, Tousuu)
         ReDim OddsWide(Tousuu, Tousuu)
+        ReDim U_KettoNum(Tousuu)
+        ReDim U_code(Tousuu, Rireki)
+        ReDim U_ziko(Tousuu, Rireki)
+        ReDim U_zyoCode(Tousuu, Rireki)
+        ReDim OddsTanSuitei(Tousuu)
+        ReDim ZyuniNew(Tousuu, 1)
+        ReDim sirusiNew(Tousuu), hensaChiRank(Tousuu), userSirusi(Tousuu), userTekisei(Tousuu, 9)
+        ReDim zyuniHensaChi(Tousuu), kin5ZyuniAve(Tousuu), kin5ZyuniMax(Tousuu), tenkaiAgariZyuni(Tousuu), tenkaiSenkouZyuni(Tousuu)
+        ReDim allNouryoku(Tousuu), ana3cyakuRitu(Tousuu), anaAll(Tousuu), anaAllKin5Sum(Tousuu), anaAllKinryoCor(Tousuu),
+            anaAllYasmiCor(Tousuu), anaHensaChi(Tousuu), anaKin5Sum(Tousuu), anaNenSum(Tousuu), anaRentaiRitu(Tousuu),
+            anaSisuu01(Tousuu), anaSisuu03(Tousuu), anaSisuuLast(Tousuu), anaWinRitu(Tousuu), kinryoHoseiNouryoku(Tousuu),
+            tekiseiBaba(Tousuu), tekiseiKankaku(Tousuu), tekiseiKisyu(Tousuu), tekiseiKyoriEnTan(Tousuu), tekiseiNouryoku(Tousuu),
+            tekiseiSougou(Tousuu), tekiseiTaizyu(Tousuu), tekiseiTenkai(Tousuu), tekiseiWaku(Tousuu), tekiseiZyo(Tousuu),
+            tenkaiAgariAve(Tousuu), tenkaiSenkouAve(Tousuu), yasumiHoseiNouryoku(Tousuu)
+        ReDim anaAllKin5CorAve(Tousuu, 1), anaAllKin5CorMax(Tousuu, 1), anaAllKin5SimpleAve(Tousuu, 1), anaAllKin5SimpleMax(Tousuu, 1),
+            anaKin5CorAve(Tousuu, 1), anaKin5CorMax(Tousuu, 1), anaKin5SimpleAve(Tousuu, 1), anaKin5SimpleMax(Tousuu, 1),
+            anaNenCorAve(Tousuu, 1), anaNenCorMax(Tousuu, 1), anaNenSimpleAve(Tousuu, 1), anaNenSimpleMax(Tousuu, 1),
+            corSisuu(Tousuu, 1), spMaxKikan(Tousuu, 1), kin5Ave(Tousuu, 1), kin5Max(Tousuu, 1), kin5Nouryoku(Tousuu, 1),
+            kin5SimpleAve(Tousuu, 1), kin5SimpleMax(Tousuu, 1), kin5Condi000Ave(Tousuu, 1), kin5Condi000Max(Tousuu, 1),
+            kin5Condi100Ave(Tousuu, 1), kin5Condi100Max(Tousuu, 1), kin5Condi200Ave(Tousuu, 1), kin5Condi200Max(Tousuu, 1),
+            nenNouryoku(Tousuu, 1), nenSimpleAve(Tousuu, 1), nenSimpleMax(Tousuu, 1), nenCondi000Ave(Tousuu, 1),
+            nenCondi000Max(Tousuu, 1), nenCondi100Ave(Tousuu, 1), nenCondi100Max(Tousuu, 1), nenCondi200Ave(Tousuu, 1),
+            nenCondi200Max(Tousuu, 1)
+        ReDim anaTopAve(Tousuu, 5), anaTopShare(Tousuu, 5), tekiseiBabaAll(Tousuu, 4), tekiseiTaizyuAll(Tousuu, 3)
+        ReDim nenCondiAve(Tousuu, 1, 2), nenCondiMax(Tousuu, 1, 2)
         ' Both loops include index 0, so a field of 18 touches rows 0 to 18.
         Dim i, j As Integer
         For i = 0 To Tousuu

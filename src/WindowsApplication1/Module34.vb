@@ -1,6 +1,6 @@
 Option Compare Text
 
-Namespace WindowsApplication1
+Namespace NarTipsterGOLD
 Module Module34
 
     Dim WebOut As String

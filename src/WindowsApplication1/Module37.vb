@@ -3,7 +3,7 @@ Option Compare Text
 Imports System.Data.OleDb
 Imports ADODB
 
-Namespace WindowsApplication1
+Namespace NarTipsterGOLD
 Module Module37
 
     ' //2018.11.03//

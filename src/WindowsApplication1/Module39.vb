@@ -1,18 +1,18 @@
 Option Explicit On
 Option Strict On
 Option Compare Text
-Namespace WindowsApplication1
+Namespace NarTipsterGOLD
 Module Module39
-    Public Sub GetHttpSSL(ByVal sUrl As String)
+    Public Function GetHttpSSL(ByVal sUrl As String) As Boolean
 
         'サーバー証明書の検証コールバックの登録
         System.Net.ServicePointManager.ServerCertificateValidationCallback =
                 New System.Net.Security.RemoteCertificateValidationCallback(AddressOf OnRemoteCertificateValidationCallback)
 
         'HTTP GETのテスト(SSL通信)
-        cls01HttpSSL.WebClientGet2.Main(sUrl)
+        Return cls01HttpSSL.WebClientGet2.Main(sUrl)
 
-    End Sub
+    End Function
     'サーバー証明書を検証するコールバック
     Private Function OnRemoteCertificateValidationCallback(ByVal sender As Object,
             ByVal certificate As System.Security.Cryptography.X509Certificates.X509Certificate,

@@ -1,7 +1,7 @@
 Option Explicit On
 Option Strict On
 Option Compare Text
-Namespace WindowsApplication1
+Namespace NarTipsterGOLD
 Module Module6
     Public Sub subSetConst()
         Dim Tar As String = "門別 札幌 盛岡 水沢 浦和 船橋 大井 川崎 金沢 笠松 名古 園田 姫路 高知 佐賀"
@@ -22,7 +22,7 @@ Module Module6
                 End If
             Next
             .cmbTarZyo.Text = "大井"
-            .txtTarDate.Text = Format(Now, "yyyy/MM/dd") & F_chengeYoubi(Now)
+            .ComboBox3.Text = Format(Now, "yyyy/MM/dd") & F_chengeYoubi(Now)
             .cmbTarRaceNo.Items.Clear()
             If booKigen = True Then
                 MaxR = 12
@@ -87,6 +87,28 @@ Module Module6
             frm00Main.butKanri.Visible = False
         End If
     End Sub
+    ''' <summary>
+    ''' Reads back the window size and first tab that the size and tab menus write under
+    ''' strIniRegName; nothing saved gives the cleared values, 1000 x 700 and tab 0.
+    ''' </summary>
+    Public Sub setIni()
+        iniFrmWidth = CInt(If(My.Computer.Registry.GetValue(strIniRegName, "iniFrmWidth", 1000), 1000))
+        iniFrmHeight = CInt(If(My.Computer.Registry.GetValue(strIniRegName, "iniFrmHeight", 700), 700))
+        iniTabNo = CInt(If(My.Computer.Registry.GetValue(strIniRegName, "iniTabNo", 0), 0))
+    End Sub
+    ''' <summary>
+    ''' Reads the figure added to JRA races (sngJraSisuuHosei) from the Gold info file's version
+    ''' table; without the file it stays 0.
+    ''' </summary>
+    Public Sub subIniJraHosei()
+        Dim rs As New ADODB.Recordset
+        If IO.File.Exists(strNarBaseFileName) = False Then Exit Sub
+        ADO_dbOpen(1, strNarBaseFileName, "YOUR_DB_PASSWORD")
+        rs.Open("SELECT * FROM version", dbCon01, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
+        sngJraSisuuHosei = CSng(rs.Fields("jraHosei").Value)
+        rs.Close()
+        dbCon01.Close()
+    End Sub
     Public Sub subKakoFile()
         Dim strExist As String
         Dim rs As New ADODB.Recordset
@@ -140,7 +162,7 @@ Module Module6
         wc = New System.Net.WebClient()
         Try
             'ダウンロード
-            wc.DownloadFile("http://files.update-site.example/nar/GoldVersionUp.exe", F_appPath() & "\GoldVersionUp.exe")
+            wc.DownloadFile(F_siteUrl("http://files.update-site.example/nar/GoldVersionUp.exe"), F_appPath() & "\GoldVersionUp.exe")
             'ダウンロードしたファイルを保存する
             wc.Dispose()
         Catch ex As Exception
