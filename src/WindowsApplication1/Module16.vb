@@ -45,8 +45,7 @@ Module Module16
 
                 My.Computer.FileSystem.CopyFile(myOFD.FileName, _
                                                 F_appPath() & "\narbase.dat", _
-                                                FileIO.UIOption.OnlyErrorDialogs, _
-                                                FileIO.UICancelOption.DoNothing)
+                                                True)
                 System.Threading.Thread.Sleep(2000)
                 MsgBox("ファイルの更新が完了しました。プログラムを再起動してください。")
                 frm00Main.Close()

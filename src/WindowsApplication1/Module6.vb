@@ -186,7 +186,7 @@ Module Module6
                 'フォルダを作成する
                 IO.Directory.CreateDirectory(F_appPath())
                 Threading.Thread.Sleep(1000)
-                My.Computer.FileSystem.CopyFile(F_myPath() & "\narbase.dat", F_appPath() & "\narbase.dat", Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.UICancelOption.DoNothing)
+                My.Computer.FileSystem.CopyFile(F_myPath() & "\narbase.dat", F_appPath() & "\narbase.dat", True)
                 Threading.Thread.Sleep(1000)
             Catch ex As Exception
                 MsgBox("ファイルコピーエラー")
