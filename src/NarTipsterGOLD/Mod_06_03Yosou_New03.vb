@@ -11,7 +11,7 @@ Module Mod_06_03Yosou_New03
     ''' the CONDI floor, each ability step reads the one before it, and U_kankaku must be filled
     ''' before the rest correction.
     ''' </summary>
-    Public Sub subYosouNew04()
+    Public Sub subYosouNew03()
 
         ' sibaDaHosei is taken off figures from the other surface; miniSisuu is the drop below the
         ' simple average at which CONDI figures are floored.
@@ -45,6 +45,15 @@ Module Mod_06_03Yosou_New03
         '休み補正能力[休み補正能力]
         pCalYasumiHoseiNouryoku()
 
+    End Sub
+
+    ''' <summary>
+    ''' The NAR prediction: the abilities of subYosouNew03 first, since the fitness ratings of
+    ''' subYosouNew02 read allNouryoku, then the figures, fitness, marks and fitness grid.
+    ''' </summary>
+    Public Sub subYosouNew04()
+        subYosouNew03()
+        subYosouNew02()
     End Sub
 
     Private Sub pCalYasumiHoseiNouryoku()

@@ -563,6 +563,7 @@ Partial Class frm00Main
         '
         Me.gridPrintBacyu.BackgroundColor = System.Drawing.SystemColors.InactiveBorder
         Me.gridPrintBacyu.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        Me.gridPrintBacyu.AllowUserToAddRows = False
         Me.gridPrintBacyu.Location = New System.Drawing.Point(0, -1)
         Me.gridPrintBacyu.Name = "gridPrintBacyu"
         Me.gridPrintBacyu.RowHeadersWidth = 51
@@ -756,6 +757,7 @@ Partial Class frm00Main
         '
         'DataGridView1
         '
+        Me.DataGridView1.AllowUserToAddRows = False
         Me.DataGridView1.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.AllCells
         Me.DataGridView1.AutoSizeRowsMode = System.Windows.Forms.DataGridViewAutoSizeRowsMode.AllCells
         Me.DataGridView1.BackgroundColor = System.Drawing.Color.White
@@ -856,6 +858,7 @@ Partial Class frm00Main
         '
         'gridBunseki
         '
+        Me.gridBunseki.AllowUserToAddRows = False
         Me.gridBunseki.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.AllCells
         Me.gridBunseki.AutoSizeRowsMode = System.Windows.Forms.DataGridViewAutoSizeRowsMode.AllCells
         Me.gridBunseki.BackgroundColor = System.Drawing.Color.White
@@ -964,6 +967,7 @@ Partial Class frm00Main
         'gridUmaBunseki
         '
         Me.gridUmaBunseki.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.gridUmaBunseki.AllowUserToAddRows = False
         Me.gridUmaBunseki.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.AllCells
         Me.gridUmaBunseki.AutoSizeRowsMode = System.Windows.Forms.DataGridViewAutoSizeRowsMode.AllCells
         Me.gridUmaBunseki.BackgroundColor = System.Drawing.Color.White
@@ -1063,6 +1067,7 @@ Partial Class frm00Main
         '
         'gridBunsekiT
         '
+        Me.gridBunsekiT.AllowUserToAddRows = False
         Me.gridBunsekiT.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.AllCells
         Me.gridBunsekiT.AutoSizeRowsMode = System.Windows.Forms.DataGridViewAutoSizeRowsMode.AllCells
         Me.gridBunsekiT.BackgroundColor = System.Drawing.Color.White
@@ -1157,6 +1162,7 @@ Partial Class frm00Main
         '
         'gridTaisen
         '
+        Me.gridTaisen.AllowUserToAddRows = False
         Me.gridTaisen.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.AllCells
         Me.gridTaisen.AutoSizeRowsMode = System.Windows.Forms.DataGridViewAutoSizeRowsMode.AllCells
         Me.gridTaisen.BackgroundColor = System.Drawing.Color.White
@@ -1193,6 +1199,7 @@ Partial Class frm00Main
         '
         'gridTaisenUma
         '
+        Me.gridTaisenUma.AllowUserToAddRows = False
         Me.gridTaisenUma.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.AllCells
         Me.gridTaisenUma.AutoSizeRowsMode = System.Windows.Forms.DataGridViewAutoSizeRowsMode.AllCells
         Me.gridTaisenUma.BackgroundColor = System.Drawing.Color.White
@@ -1317,6 +1324,7 @@ Partial Class frm00Main
         '
         'gridSenko
         '
+        Me.gridSenko.AllowUserToAddRows = False
         Me.gridSenko.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.AllCells
         Me.gridSenko.AutoSizeRowsMode = System.Windows.Forms.DataGridViewAutoSizeRowsMode.AllCells
         Me.gridSenko.BackgroundColor = System.Drawing.Color.White
@@ -1357,6 +1365,7 @@ Partial Class frm00Main
         'gridKensyou02
         '
         Me.gridKensyou02.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.gridKensyou02.AllowUserToAddRows = False
         Me.gridKensyou02.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.AllCells
         Me.gridKensyou02.AutoSizeRowsMode = System.Windows.Forms.DataGridViewAutoSizeRowsMode.AllCells
         Me.gridKensyou02.BackgroundColor = System.Drawing.Color.White
@@ -1391,6 +1400,7 @@ Partial Class frm00Main
         'gridKensyou
         '
         Me.gridKensyou.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.gridKensyou.AllowUserToAddRows = False
         Me.gridKensyou.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.AllCells
         Me.gridKensyou.AutoSizeRowsMode = System.Windows.Forms.DataGridViewAutoSizeRowsMode.AllCells
         Me.gridKensyou.BackgroundColor = System.Drawing.Color.White

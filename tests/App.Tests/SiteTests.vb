@@ -1,0 +1,16 @@
+Public Class SiteTests
+    <Fact>
+    Public Sub TheSiteSettingRewritesEveryAddress()
+        Assert.Equal("http://127.0.0.1:8090/www2.keiba.go.jp/KeibaWeb/TodayRaceInfo/DebaTable?k_raceNo=1",
+                     F_siteUrl("https://www2.keiba.go.jp/KeibaWeb/TodayRaceInfo/DebaTable?k_raceNo=1"))
+    End Sub
+
+    <Fact>
+    Public Sub APageTheSiteDoesNotHaveIsNotRead()
+        Ui.Run(Sub()
+                   Assert.False(GetHttpSSL("https://www2.keiba.go.jp/KeibaWeb/TodayRaceInfo/DebaTable?k_raceNo=99"))
+                   Assert.True(GetHttpSSL("http://www.version-site.example/version.html"))
+                   Assert.Equal("1.0.0", strHtml)
+               End Sub)
+    End Sub
+End Class
