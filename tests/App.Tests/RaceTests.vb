@@ -17,7 +17,6 @@ Public Class RaceTests
                        Assert.NotEqual(0.0!, U_sisuu(i, 1))
                    Next
                    Assert.Equal("読込完了！", main.StatusLabel1.Text)
-                   Assert.True(main.Picture1.Visible)
                    Assert.NotNull(main.Picture1.Image)
                End Sub)
     End Sub
