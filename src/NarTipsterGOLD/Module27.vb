@@ -88,7 +88,7 @@ Module Module27
     Sub subKaisaiZenzitu()
         Dim yokuzitu As Integer
         '前日
-        Dim tarDate As Date = frm01Kaisai.Label1.Text
+        Dim tarDate As Date = CDate(Mid(frm01Kaisai.Label1.Text, 1, 10))
         For yokuzitu = 0 To 1
             Select Case yokuzitu
                 Case 0
@@ -109,7 +109,7 @@ Module Module27
     Sub subKaisaiYokuzitu()
         Dim yokuzitu As Integer
         '翌日
-        Dim tarDate As Date = frm01Kaisai.Label1.Text
+        Dim tarDate As Date = CDate(Mid(frm01Kaisai.Label1.Text, 1, 10))
         For yokuzitu = 0 To 1
             Select Case yokuzitu
                 Case 0

@@ -1233,6 +1233,7 @@ Partial Class frm00Main
         Me.gridOdds2.BorderStyle = System.Windows.Forms.BorderStyle.None
         Me.gridOdds2.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.gridOdds2.GridColor = System.Drawing.Color.Gray
+        Me.gridOdds2.AllowUserToAddRows = False
         Me.gridOdds2.Location = New System.Drawing.Point(272, 60)
         Me.gridOdds2.Name = "gridOdds2"
         Me.gridOdds2.RowHeadersWidth = 51
@@ -1246,6 +1247,7 @@ Partial Class frm00Main
         Me.gridOdds.BorderStyle = System.Windows.Forms.BorderStyle.None
         Me.gridOdds.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.gridOdds.GridColor = System.Drawing.Color.Gray
+        Me.gridOdds.AllowUserToAddRows = False
         Me.gridOdds.Location = New System.Drawing.Point(8, 50)
         Me.gridOdds.Name = "gridOdds"
         Me.gridOdds.RowHeadersWidth = 51
@@ -1455,6 +1457,7 @@ Partial Class frm00Main
         Me.gridKextukaOdds.BackgroundColor = System.Drawing.SystemColors.Window
         Me.gridKextukaOdds.BorderStyle = System.Windows.Forms.BorderStyle.None
         Me.gridKextukaOdds.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        Me.gridKextukaOdds.AllowUserToAddRows = False
         Me.gridKextukaOdds.Location = New System.Drawing.Point(26, 272)
         Me.gridKextukaOdds.Margin = New System.Windows.Forms.Padding(2)
         Me.gridKextukaOdds.Name = "gridKextukaOdds"
@@ -1481,6 +1484,7 @@ Partial Class frm00Main
         Me.gridKyoSeiseki.BackgroundColor = System.Drawing.SystemColors.Window
         Me.gridKyoSeiseki.BorderStyle = System.Windows.Forms.BorderStyle.None
         Me.gridKyoSeiseki.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        Me.gridKyoSeiseki.AllowUserToAddRows = False
         Me.gridKyoSeiseki.Location = New System.Drawing.Point(26, 58)
         Me.gridKyoSeiseki.Margin = New System.Windows.Forms.Padding(2)
         Me.gridKyoSeiseki.Name = "gridKyoSeiseki"
@@ -1535,6 +1539,7 @@ Partial Class frm00Main
         '
         Me.gridTekiseiMoto.BackgroundColor = System.Drawing.Color.White
         Me.gridTekiseiMoto.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        Me.gridTekiseiMoto.AllowUserToAddRows = False
         Me.gridTekiseiMoto.Location = New System.Drawing.Point(28, 351)
         Me.gridTekiseiMoto.Margin = New System.Windows.Forms.Padding(2)
         Me.gridTekiseiMoto.Name = "gridTekiseiMoto"
@@ -1547,6 +1552,7 @@ Partial Class frm00Main
         '
         Me.DataGridView2.BackgroundColor = System.Drawing.Color.White
         Me.DataGridView2.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        Me.DataGridView2.AllowUserToAddRows = False
         Me.DataGridView2.Location = New System.Drawing.Point(560, 20)
         Me.DataGridView2.Margin = New System.Windows.Forms.Padding(2)
         Me.DataGridView2.Name = "DataGridView2"

@@ -87,6 +87,7 @@ Partial Class frm01Kaisai
         DataGridViewCellStyle1.SelectionForeColor = System.Drawing.Color.Blue
         DataGridViewCellStyle1.WrapMode = System.Windows.Forms.DataGridViewTriState.[False]
         Me.gridYokuzitu.DefaultCellStyle = DataGridViewCellStyle1
+        Me.gridYokuzitu.AllowUserToAddRows = False
         Me.gridYokuzitu.Location = New System.Drawing.Point(10, 234)
         Me.gridYokuzitu.Name = "gridYokuzitu"
         Me.gridYokuzitu.ReadOnly = True
@@ -136,6 +137,7 @@ Partial Class frm01Kaisai
         DataGridViewCellStyle3.SelectionForeColor = System.Drawing.SystemColors.HighlightText
         DataGridViewCellStyle3.WrapMode = System.Windows.Forms.DataGridViewTriState.[False]
         Me.gridHonzitu.DefaultCellStyle = DataGridViewCellStyle3
+        Me.gridHonzitu.AllowUserToAddRows = False
         Me.gridHonzitu.Location = New System.Drawing.Point(12, 78)
         Me.gridHonzitu.Margin = New System.Windows.Forms.Padding(2, 2, 2, 2)
         Me.gridHonzitu.Name = "gridHonzitu"
@@ -169,6 +171,7 @@ Partial Class frm01Kaisai
         DataGridViewCellStyle4.SelectionForeColor = System.Drawing.Color.Blue
         DataGridViewCellStyle4.WrapMode = System.Windows.Forms.DataGridViewTriState.[False]
         Me.DataGridView1.DefaultCellStyle = DataGridViewCellStyle4
+        Me.DataGridView1.AllowUserToAddRows = False
         Me.DataGridView1.Location = New System.Drawing.Point(14, 384)
         Me.DataGridView1.Name = "DataGridView1"
         Me.DataGridView1.ReadOnly = True

@@ -20,7 +20,7 @@ Public Class frm01Kaisai
         ' Only the first two characters are passed on as the place.
         wBasyo = Mid(wBasyo, 1, 2)
 
-        Dim wdtmHiduke As Date = CDate(Label2.Text)
+        Dim wdtmHiduke As Date = CDate(Mid(Label2.Text, 1, 10))
 
         wGridYokuzitu = Nothing
 
@@ -57,7 +57,7 @@ Public Class frm01Kaisai
         wBasyo = wBasyo.Trim()
         wBasyo = Mid(wBasyo, 1, 2)
 
-        Dim wdtmHiduke As Date = CDate(Label1.Text)
+        Dim wdtmHiduke As Date = CDate(Mid(Label1.Text, 1, 10))
 
         wGridHonzitu = Nothing
 
@@ -90,7 +90,7 @@ Public Class frm01Kaisai
         '場所を取り出し
         Dim wBasyo As String = DataGridView1.Item(0, wGridHonzitu.CurrentCell.RowIndex).Value
 
-        Dim wdtmHiduke As Date = CDate(Label4.Text)
+        Dim wdtmHiduke As Date = CDate(Mid(Label4.Text, 1, 10))
 
         wGridHonzitu = Nothing
 

@@ -51,6 +51,7 @@ Partial Class frm04Seiseki
         Me.GridView_kakuninn.AllowUserToOrderColumns = True
         Me.GridView_kakuninn.BackgroundColor = System.Drawing.SystemColors.ButtonFace
         Me.GridView_kakuninn.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        Me.GridView_kakuninn.AllowUserToAddRows = False
         Me.GridView_kakuninn.Location = New System.Drawing.Point(30, 185)
         Me.GridView_kakuninn.Name = "GridView_kakuninn"
         Me.GridView_kakuninn.RowTemplate.Height = 21

@@ -49,6 +49,7 @@ Partial Class frm07Kextuka
         'gridMain
         '
         Me.gridMain.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        Me.gridMain.AllowUserToAddRows = False
         Me.gridMain.Location = New System.Drawing.Point(12, 48)
         Me.gridMain.Name = "gridMain"
         Me.gridMain.Size = New System.Drawing.Size(660, 300)
@@ -57,6 +58,7 @@ Partial Class frm07Kextuka
         'DataGridView1
         '
         Me.DataGridView1.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        Me.DataGridView1.AllowUserToAddRows = False
         Me.DataGridView1.Location = New System.Drawing.Point(12, 354)
         Me.DataGridView1.Name = "DataGridView1"
         Me.DataGridView1.Size = New System.Drawing.Size(660, 300)

@@ -39,6 +39,7 @@ Partial Class frm10UserAnal
         'DataGridView1
         '
         Me.DataGridView1.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        Me.DataGridView1.AllowUserToAddRows = False
         Me.DataGridView1.Location = New System.Drawing.Point(12, 48)
         Me.DataGridView1.Name = "DataGridView1"
         Me.DataGridView1.Size = New System.Drawing.Size(660, 300)

@@ -70,7 +70,7 @@ Public Module Ui
     End Sub
 
     Private Sub AnswerBoxes(sender As Object, e As EventArgs)
-        For Each f In Application.OpenForms.Cast(Of Form)().ToList()
+        For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) Not x.IsDisposed).ToList()
             If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible Then
                 Dim text = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                 Messages.Add(CStr(text.GetValue(f)))

@@ -1,0 +1,44 @@
+Imports System.Reflection
+
+Public Class KaisaiTests
+    Private Shared Sub ClickCell(grid As DataGridView, column As Integer, row As Integer)
+        grid.CurrentCell = grid(column, row)
+        GetType(DataGridView).GetMethod("OnCellContentClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grid, {New DataGridViewCellEventArgs(column, row)})
+    End Sub
+
+    <Fact>
+    Public Sub TheMeetingsOfTodayAndTomorrowComeFromTheGoldInfoFile()
+        Ui.Run(Sub()
+                   My.MyProject.Forms.frm00Main.Show()
+                   subKaisaiRead02()
+                   Dim kaisai = My.MyProject.Forms.frm01Kaisai
+                   Assert.Equal(Format(Today, "yyyy/MM/dd") & F_chengeYoubi(Today), kaisai.Label1.Text)
+                   Assert.Equal("大井", CStr(kaisai.gridHonzitu(0, 0).Value).Trim())
+                   Assert.Equal("園田", CStr(kaisai.gridHonzitu(0, 1).Value).Trim())
+                   Assert.Equal("川崎", CStr(kaisai.gridYokuzitu(0, 0).Value).Trim())
+                   ' Behind the expiry check only race 1 is offered.
+                   Assert.Equal("1R", CStr(kaisai.gridHonzitu(1, 0).Value))
+                   Assert.True(String.IsNullOrEmpty(CStr(kaisai.gridHonzitu(2, 0).Value)))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ThePreviousDaysButtonWalksBackToASampleDayAndAClickReadsTheRace()
+        Ui.Run(Sub()
+                   My.MyProject.Forms.frm00Main.Show()
+                   subKaisaiRead02()
+                   Dim kaisai = My.MyProject.Forms.frm01Kaisai
+                   For n = 1 To 1000
+                       If kaisai.Label1.Text.StartsWith("2026/12/10") Then Exit For
+                       kaisai.butZenzitu.PerformClick()
+                   Next
+                   Assert.Equal("2026/12/10(木)", kaisai.Label1.Text)
+                   Assert.Equal("2026/12/11(金)", kaisai.Label2.Text)
+                   Assert.Equal("名古屋", CStr(kaisai.gridYokuzitu(0, 1).Value).Trim())
+                   ClickCell(kaisai.gridHonzitu, 1, 1)
+                   Assert.Equal("園田", R_zyo)
+                   Assert.Equal(4, R_tousuu)
+                   Assert.Equal("園田", My.MyProject.Forms.frm00Main.cmbTarZyo.Text)
+               End Sub)
+    End Sub
+End Class
