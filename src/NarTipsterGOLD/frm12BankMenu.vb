@@ -6,15 +6,28 @@ Namespace NarTipsterGOLD
 Public Class frm12BankMenu
     Public buttBankRace() As Button
     Public comboBankMemo() As ComboBox
+    Private listing As Boolean
 
     Private Sub frm12BankMenu_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         TextBox1.Text = Format(Today, "yyyy/MM/dd")
         Call subBankAddItem()
-        Call subBankListUp()
+        Call ListUp()
     End Sub
 
     Private Sub Button3_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button3.Click
-        Call subBankListUp()
+        Call ListUp()
+    End Sub
+
+    ''' <summary>
+    ''' Filling the combos is no choice of a memo, so nothing is saved meanwhile.
+    ''' </summary>
+    Private Sub ListUp()
+        listing = True
+        Try
+            Call subBankListUp()
+        Finally
+            listing = False
+        End Try
     End Sub
 
     ''' <summary>
@@ -28,6 +41,7 @@ Public Class frm12BankMenu
     End Sub
 
     Public Sub comboBankMemo_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        If listing Then Exit Sub
         Call subBankMemo()
     End Sub
 End Class

@@ -265,6 +265,7 @@ Namespace ADODB
         Friend Function OpenFile(connectionString As String) As SqliteConnection
             Dim m = Regex.Match(connectionString, "Data Source\s*=\s*([^;]+)", RegexOptions.IgnoreCase)
             Dim path = m.Groups(1).Value.Trim().Replace("\"c, "/"c)
+            If path.Length > 1 AndAlso path(1) = ":"c Then path = path.Substring(2)
             If Not IO.File.Exists(path) Then Throw New IO.FileNotFoundException("Could not find file '" & path & "'.", path)
             Dim db As New SqliteConnection("Data Source=" & path & ";Version=3;FailIfMissing=True")
             db.Open()

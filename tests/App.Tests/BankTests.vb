@@ -1,0 +1,22 @@
+Public Class BankTests
+    <Fact>
+    Public Sub TheDaysBankRacesAreListedAndAChosenMemoIsSaved()
+        Ui.MakeDb("/VB/NarTipsterGOLD/DB/Rana.mdb", "src/Data/Rana.sql", "stubs/data/Rana.sql")
+        Ui.Run(Sub()
+                   Dim bank = My.MyProject.Forms.frm12BankMenu
+                   bank.Show()
+                   Assert.Equal(19, bank.buttBankRace.Length)
+                   bank.TextBox1.Text = "2026/12/10"
+                   bank.Button3.PerformClick()
+                   ' Bank01 only, the earliest start first.
+                   Assert.Equal("園田26121001", bank.buttBankRace(0).Text)
+                   Assert.Equal("大井26121001", bank.buttBankRace(1).Text)
+                   Assert.Equal("", bank.buttBankRace(2).Text)
+                   Assert.Equal("B", bank.comboBankMemo(1).Text)
+                   bank.comboBankMemo(0).SelectedIndex = 3
+                   bank.Button3.PerformClick()
+                   Assert.Equal("D", bank.comboBankMemo(0).Text)
+                   Assert.Equal("B", bank.comboBankMemo(1).Text)
+               End Sub)
+    End Sub
+End Class
