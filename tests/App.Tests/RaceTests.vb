@@ -65,3 +65,23 @@ Public Class RaceTests
                End Sub)
     End Sub
 End Class
+
+Public Class CsvTests
+    <Fact>
+    Public Sub TheRatingsCsvHasARowForEachHorseInShiftJis()
+        Dim file = Path.Combine(Ui.DataFolder, "ratings.csv")
+        Ui.Run(Sub()
+                   Dim main = My.MyProject.Forms.frm00Main
+                   main.Show()
+                   Assert.True(funRaceRead("大井", #12/10/2026#, 1))
+                   Ui.FileName = file
+                   main.指数のCSV出力ToolStripMenuItem.PerformClick()
+               End Sub)
+        Dim lines = IO.File.ReadAllLines(file, Text.Encoding.GetEncoding("shift_jis")).Where(Function(l) l <> "").ToArray()
+        Assert.Equal("枠番,馬番,馬名", lines(0))
+        Assert.Equal(6, lines.Length)
+        Assert.StartsWith("1,1,サンプルアカ,", lines(1))
+        Assert.StartsWith("5,5,サンプルシロ,", lines(5))
+        Assert.Equal(3 + 3, lines(1).Split(","c).Length)
+    End Sub
+End Class

@@ -10,6 +10,8 @@ Imports Mono.Data.Sqlite
 Public Module Ui
     Public ReadOnly Messages As New List(Of String)
     Public Answer As DialogResult = DialogResult.OK
+    ''' <summary>The path typed into the next file dialog; other dialogs are confirmed with OK.</summary>
+    Public FileName As String
     Public ReadOnly DataFolder As String = Path.Combine(Path.GetTempPath(), "tipster-tests")
     Private ReadOnly work As New Concurrent.BlockingCollection(Of Action)
     Private uiThread As Thread
@@ -75,6 +77,10 @@ Public Module Ui
                 Dim text = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                 Messages.Add(CStr(text.GetValue(f)))
                 f.DialogResult = Answer
+            ElseIf f.GetType().Name = "DialogForm" AndAlso f.Visible Then
+                Dim nameBox = f.Controls.OfType(Of ComboBox)().FirstOrDefault(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
+                If nameBox IsNot Nothing Then nameBox.Text = FileName
+                f.Controls.OfType(Of Button)().First(Function(b) {"OK", "Save", "Open"}.Contains(b.Text)).PerformClick()
             End If
         Next
     End Sub
