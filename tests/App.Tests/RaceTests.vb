@@ -70,6 +70,7 @@ Public Class CsvTests
     <Fact>
     Public Sub TheRatingsCsvHasARowForEachHorseInShiftJis()
         Dim file = Path.Combine(Ui.DataFolder, "ratings.csv")
+        IO.File.Delete(file)
         Ui.Run(Sub()
                    Dim main = My.MyProject.Forms.frm00Main
                    main.Show()

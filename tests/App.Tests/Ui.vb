@@ -80,7 +80,8 @@ Public Module Ui
             ElseIf f.GetType().Name = "DialogForm" AndAlso f.Visible Then
                 Dim nameBox = f.Controls.OfType(Of ComboBox)().FirstOrDefault(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
                 If nameBox IsNot Nothing Then nameBox.Text = FileName
-                f.Controls.OfType(Of Button)().First(Function(b) {"OK", "Save", "Open"}.Contains(b.Text)).PerformClick()
+                Dim confirm = f.Controls.OfType(Of Button)().First(Function(b) {"OK", "Save", "Open"}.Contains(b.Text))
+                f.BeginInvoke(New Action(AddressOf confirm.PerformClick))
             End If
         Next
     End Sub
