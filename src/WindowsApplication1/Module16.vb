@@ -8,8 +8,8 @@ Module Module16
 
     Public Sub subBabaFile()
         '　歴代成績ファイルコピー
-        Dim cnKako As System.Data.OleDb.OleDbConnection
-        Dim cmdKako As System.Data.OleDb.OleDbDataAdapter
+        Dim cnKako As OleDb.OleDbConnection
+        Dim cmdKako As OleDb.OleDbDataAdapter
         Dim dsKako As DataSet
 
         Dim myOFD As New OpenFileDialog()
@@ -24,10 +24,10 @@ Module Module16
         myOFD.CheckPathExists = True
         'ダイアログを表示する
         If myOFD.ShowDialog() = DialogResult.OK Then
-            cnKako = New System.Data.OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0; " & "Data Source=" & myOFD.FileName & ";Persist Security Info=True" & ";Jet OLEDB:Database Password=YOUR_DB_PASSWORD")
+            cnKako = New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0; " & "Data Source=" & myOFD.FileName & ";Persist Security Info=True" & ";Jet OLEDB:Database Password=YOUR_DB_PASSWORD")
             Dim cmdstr As String = "SELECT * FROM version"
             Try
-                cmdKako = New System.Data.OleDb.OleDbDataAdapter(cmdstr, cnKako)
+                cmdKako = New OleDb.OleDbDataAdapter(cmdstr, cnKako)
                 dsKako = New DataSet("dsVersion")
                 cmdKako.Fill(dsKako, "dsVersion")
                 If dsKako.Tables(0).Columns.Count = 1 Then

@@ -21,6 +21,19 @@ Public Module Ui
     End Function
 
     ''' <summary>Makes a database file from its schema and sample rows.</summary>
+    Public Function AppFile(name As String) As String
+        Return Path.Combine(DataFolder, "tipsterGOLD", name)
+    End Function
+
+    ''' <summary>Waits for the program's asynchronous work, pumping its events.</summary>
+    Public Sub PumpUntil(done As Func(Of Boolean))
+        Dim t0 = Now
+        Do Until done() OrElse (Now - t0).TotalSeconds > 20
+            Application.DoEvents()
+            Thread.Sleep(20)
+        Loop
+    End Sub
+
     Public Sub MakeDb(file As String, ParamArray sqlFiles As String())
         If IO.File.Exists(file) Then IO.File.Delete(file)
         Using db As New SqliteConnection("Data Source=" & file), cmd = db.CreateCommand()
@@ -55,6 +68,8 @@ Public Module Ui
         Directory.CreateDirectory(Path.Combine(DataFolder, "tipsterGOLD"))
         MakeDb(Path.Combine(DataFolder, "tipsterGOLD", "narbase.dat"), "src/Data/narbase.sql", "stubs/data/narbase.sql")
         MakeDb(Path.Combine(DataFolder, "tipsterGOLD", "RaceResult.dat"), "src/Data/RaceResult.sql", "stubs/data/RaceResult.sql")
+        Directory.CreateDirectory(Repo("stubs/Site/pages/racedata.example/nar"))
+        MakeDb(Repo("stubs/Site/pages/racedata.example/nar/RaceResult.dat"), "src/Data/RaceResult.sql", "stubs/data/RaceResult.sql")
         Dim site As New Thread(Sub() Global.Site.Main({"http://127.0.0.1:8090/", Repo("stubs/Site/pages")})) With {.IsBackground = True}
         site.Start()
         uiThread = New Thread(AddressOf RunLoop) With {.IsBackground = True}
