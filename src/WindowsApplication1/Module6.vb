@@ -35,10 +35,11 @@ Module Module6
             .cmbTarRaceNo.DropDownStyle = ComboBoxStyle.DropDownList
             .cmbTarRaceNo.Text = "1R"
             .cmbTarRaceNo.BackColor = Color.White
-            .cmbOddsSel.Items.Add("馬連")
-            .cmbOddsSel.Items.Add("馬単")
+            .cmbOddsSel.Items.Add("単勝")
+            .cmbOddsSel.Items.Add("単勝＋馬連")
+            .cmbOddsSel.Items.Add("単勝＋馬単")
             .cmbOddsSel.Items.Add("ワイド")
-            .cmbOddsSel.Text = "馬連"
+            .cmbOddsSel.Text = "単勝＋馬連"
         End With
     End Sub
     Public Sub subSetKigen()

@@ -1,0 +1,76 @@
+Public Class AnalysisTests
+    ''' <summary>Clicks a button as a user does: on its own tab.</summary>
+    Private Shared Sub Click(button As Button)
+        Dim page As Control = button
+        Do Until TypeOf page Is TabPage
+            page = page.Parent
+        Loop
+        CType(page.Parent, TabControl).SelectedTab = CType(page, TabPage)
+        button.PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub TheFigureAnalysisFollowsItsFilters()
+        Ui.Run(Sub()
+                   Dim main = My.MyProject.Forms.frm00Main
+                   main.Show()
+                   Assert.True(funRaceRead("大井", #12/10/2026#, 1))
+                   main.cmbZyo.Text = "全場"
+                   Click(main.Button3)
+                   ' サンプルアカ ran three times: 大井, 川崎 and 船橋.
+                   Dim all = CStr(main.gridBunseki(13, 0).Value)
+                   Assert.Equal(3, all.Split("-"c).Sum(Function(n) CInt(n)))
+                   main.cmbZyo.Text = "大井"
+                   Assert.Equal(Color.LightPink, main.cmbZyo.BackColor)
+                   Click(main.Button3)
+                   Assert.Equal(1, CStr(main.gridBunseki(13, 0).Value).Split("-"c).Sum(Function(n) CInt(n)))
+                   Assert.Equal(Color.White, main.cmbZyo.BackColor)
+                   main.cmbZyo.Text = "全場"
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheOtherAnalysesFillTheirGridsAndChart()
+        Ui.Run(Sub()
+                   Dim main = My.MyProject.Forms.frm00Main
+                   main.Show()
+                   Assert.True(funRaceRead("大井", #12/10/2026#, 1))
+                   Ui.Messages.Clear()
+                   Click(main.Button2)
+                   Click(main.Button4)
+                   Assert.True(main.gridUmaBunseki.RowCount > 1)
+                   Click(main.Button10)
+                   Assert.Equal(R_tousuu + 1, main.gridSenko.RowCount)
+                   Click(main.Button7)
+                   Assert.Equal(1, main.ComboBox2.SelectedIndex)
+                   Click(main.Button8)
+                   Click(main.Button8)
+                   Assert.Equal(R_tousuu - 1, main.ComboBox2.SelectedIndex)
+                   Assert.Equal(R_tousuu, main.gridTekiseiMoto.RowCount - 1)
+                   Click(main.Button9)
+                   Dim kensyou = main.gridKensyou.Visible
+                   Assert.NotEqual(kensyou, main.gridKensyou02.Visible)
+                   Click(main.Button9)
+                   Assert.NotEqual(kensyou, main.gridKensyou.Visible)
+                   Assert.Empty(Ui.Messages)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub OddsAreReadIntoTheOddsGrids()
+        Ui.Run(Sub()
+                   Dim main = My.MyProject.Forms.frm00Main
+                   main.Show()
+                   Assert.True(funRaceRead("大井", #12/10/2026#, 1))
+                   Assert.Equal("単勝＋馬連", main.cmbOddsSel.Text)
+                   Click(main.butOdds)
+                   Assert.Equal("オッズ読込完了！", main.StatusLabel1.Text)
+                   Assert.Equal(2.6!, OddsTan(4))
+                   Assert.Equal(40.0!, OddsUmaRen(2, 1))
+                   Assert.Equal(40.0!, OddsUmaTan(1, 2))
+                   Assert.Equal(96.0!, Odds3renTan(1, 2, 3))
+                   Assert.Equal(R_tousuu + 1, main.gridOdds.RowCount)
+                   Assert.True(OddsTanSuitei(4) > 0)
+               End Sub)
+    End Sub
+End Class
