@@ -106,3 +106,30 @@ Public Class FileTests
         Assert.False(booKanri)
     End Sub
 End Class
+
+Public Class BackupSiteTests
+    <Fact>
+    Public Sub AfterTheSwitchRaceOneIsReadFromTheBackupSite()
+        Ui.Run(Sub()
+                   Dim main = My.MyProject.Forms.frm00Main
+                   main.Show()
+                   Ui.Answer = DialogResult.Yes
+                   main.予備読込サイトへの切替ToolStripMenuItem.PerformClick()
+                   Ui.Answer = DialogResult.OK
+                   Try
+                       Assert.Equal("Rakuten", strTarSite)
+                       Ui.Messages.Clear()
+                       Assert.True(funRaceRead("大井", #12/10/2026#, 1))
+                       Assert.Empty(Ui.Messages)
+                       Assert.Equal(5, R_tousuu)
+                       Assert.Equal("サンプルキイ", U_name(3))
+                       Assert.Equal("https://keiba.rakuten.co.jp/horse_detail/detail/HORSEID/2021100003", U_url(3))
+                       Assert.Equal(1200, R_kyori)
+                       Assert.Equal(#11/20/2026#, U_date(3, 1))
+                       Assert.NotEqual(0.0!, U_sisuu(3, 1))
+                   Finally
+                       strTarSite = "NAR"
+                   End Try
+               End Sub)
+    End Sub
+End Class
