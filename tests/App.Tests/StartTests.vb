@@ -11,6 +11,7 @@ Public Class StartTests
                    Assert.True(booKako)
                    Assert.Equal(#11/30/2026#, datKakoVersion)
                    Assert.Equal("", main.ToolStripStatusLabel2.Text)
+                   Assert.True(My.MyProject.Forms.frm03Kigen.Visible)
                End Sub)
     End Sub
 End Class
