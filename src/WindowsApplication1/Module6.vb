@@ -21,6 +21,9 @@ Module Module6
                     .cmbTarZyo.Items.Add(strZyoName(i))
                 End If
             Next
+            For i = 1 To 10
+                .cmbTarZyo.Items.Add("Ｊ" & F_convertJraCodeToName(Format(i, "00")))
+            Next
             .cmbTarZyo.Text = "大井"
             .ComboBox3.Text = Format(Now, "yyyy/MM/dd") & F_chengeYoubi(Now)
             .cmbTarRaceNo.Items.Clear()
