@@ -24,20 +24,4 @@ Public Class JraTests
                    Assert.Equal(R_tousuu + 1, main.DataGridView1.RowCount)
                End Sub)
     End Sub
-
-    <Fact>
-    Public Sub TheMeetingsListOffersTheDaysJraVenues()
-        Ui.Run(Sub()
-                   My.MyProject.Forms.frm00Main.Show()
-                   subKaisaiRead02()
-                   Dim kaisai = My.MyProject.Forms.frm01Kaisai
-                   For n = 1 To 1000
-                       If kaisai.Label1.Text.StartsWith("2026/12/10") Then Exit For
-                       kaisai.butZenzitu.PerformClick()
-                   Next
-                   Assert.Equal("Ｊ東京", kaisai.DataGridView1(0, 0).Value)
-                   Assert.Equal("Ｊ阪神", kaisai.DataGridView1(0, 1).Value)
-                   Assert.Equal("1R", kaisai.DataGridView1(1, 0).Value)
-               End Sub)
-    End Sub
 End Class

@@ -35,6 +35,10 @@ Public Class KaisaiTests
                    Assert.Equal("2026/12/10(木)", kaisai.Label1.Text)
                    Assert.Equal("2026/12/11(金)", kaisai.Label2.Text)
                    Assert.Equal("名古屋", CStr(kaisai.gridYokuzitu(0, 1).Value).Trim())
+                   ' The day's JRA venues, race 1 only behind the expiry check.
+                   Assert.Equal("Ｊ東京", kaisai.DataGridView1(0, 0).Value)
+                   Assert.Equal("Ｊ阪神", kaisai.DataGridView1(0, 1).Value)
+                   Assert.Equal("1R", kaisai.DataGridView1(1, 0).Value)
                    ClickCell(kaisai.gridHonzitu, 1, 1)
                    Assert.Equal("園田", R_zyo)
                    Assert.Equal(4, R_tousuu)
