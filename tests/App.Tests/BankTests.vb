@@ -17,6 +17,11 @@ Public Class BankTests
                    bank.Button3.PerformClick()
                    Assert.Equal("D", bank.comboBankMemo(0).Text)
                    Assert.Equal("B", bank.comboBankMemo(1).Text)
+                   ' A race button reads its race in the main window.
+                   My.MyProject.Forms.frm00Main.Show()
+                   bank.buttBankRace(1).PerformClick()
+                   Assert.Equal("大井26121001", R_code)
+                   Assert.Equal(5, R_tousuu)
                End Sub)
     End Sub
 End Class

@@ -35,6 +35,7 @@ Public Module Ui
     End Sub
 
     Public Sub MakeDb(file As String, ParamArray sqlFiles As String())
+        Directory.CreateDirectory(Path.GetDirectoryName(file))
         If IO.File.Exists(file) Then IO.File.Delete(file)
         Using db As New SqliteConnection("Data Source=" & file), cmd = db.CreateCommand()
             db.Open()
@@ -65,10 +66,8 @@ Public Module Ui
     Private Sub Start()
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", DataFolder)
         Environment.SetEnvironmentVariable("NAR_SITE", "http://127.0.0.1:8090/")
-        Directory.CreateDirectory(Path.Combine(DataFolder, "tipsterGOLD"))
         MakeDb(Path.Combine(DataFolder, "tipsterGOLD", "narbase.dat"), "src/Data/narbase.sql", "stubs/data/narbase.sql")
         MakeDb(Path.Combine(DataFolder, "tipsterGOLD", "RaceResult.dat"), "src/Data/RaceResult.sql", "stubs/data/RaceResult.sql")
-        Directory.CreateDirectory(Repo("stubs/Site/pages/racedata.example/nar"))
         MakeDb(Repo("stubs/Site/pages/racedata.example/nar/RaceResult.dat"), "src/Data/RaceResult.sql", "stubs/data/RaceResult.sql")
         Dim site As New Thread(Sub() Global.Site.Main({"http://127.0.0.1:8090/", Repo("stubs/Site/pages")})) With {.IsBackground = True}
         site.Start()
