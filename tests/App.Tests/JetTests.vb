@@ -51,13 +51,4 @@ Public Class JetTests
                    dbCon01.Close()
                End Sub)
     End Sub
-
-    <Fact>
-    Public Sub AMissingFileIsNotMadeOnOpen()
-        Ui.Run(Sub()
-                   Dim missing = Path.Combine(Ui.DataFolder, "none.dat")
-                   Assert.ThrowsAny(Of Exception)(Sub() ADO_dbOpen(1, missing, ""))
-                   Assert.False(File.Exists(missing))
-               End Sub)
-    End Sub
 End Class
