@@ -74,3 +74,24 @@ Public Class AnalysisTests
                End Sub)
     End Sub
 End Class
+
+Public Class ResultTests
+    <Fact>
+    Public Sub TheResultsAreReadAndShownBeforeTheMakersPostingStep()
+        Ui.Run(Sub()
+                   Dim main = My.MyProject.Forms.frm00Main
+                   main.Show()
+                   Assert.True(funRaceRead("大井", #12/10/2026#, 1))
+                   main.TabMain.SelectedTab = CType(main.Button5.Parent, TabPage)
+                   ' The last step posts to Twitter from the maker's files under C:\VB\Shop, which
+                   ' no user's machine has.
+                   Assert.ThrowsAny(Of Exception)(Sub() main.Button5.PerformClick())
+                   Assert.Equal("2着", main.gridKyoSeiseki(0, 2).Value)
+                   Assert.Equal("2番", main.gridKyoSeiseki(2, 2).Value)
+                   Assert.Equal("サンプルアオ", main.gridKyoSeiseki(3, 2).Value)
+                   Assert.Equal(1, U_cyaku(4, 0))
+                   Assert.Equal("260円", main.gridKextukaOdds(1, 0).Value)
+                   Assert.Equal("3,250円", main.gridKextukaOdds(1, 1).Value)
+               End Sub)
+    End Sub
+End Class
