@@ -260,7 +260,7 @@ Namespace ADODB
     End Class
 
     ''' <summary>Jet SQL on SQLite: the file, the dialect, and the values' types.</summary>
-    Public Module JetSql
+    Friend Module JetSql
 
         Friend Function OpenFile(connectionString As String) As SqliteConnection
             Dim m = Regex.Match(connectionString, "Data Source\s*=\s*([^;]+)", RegexOptions.IgnoreCase)
@@ -273,7 +273,7 @@ Namespace ADODB
         End Function
 
         ''' <summary>#date# literals become ISO text, the form in which the files hold dates.</summary>
-        Public Function Translate(sql As String) As String
+        Friend Function Translate(sql As String) As String
             Return Regex.Replace(sql, "#([^#']+)#",
                 Function(m) "'" & ToText(Date.Parse(m.Groups(1).Value, CultureInfo.InvariantCulture)) & "'")
         End Function
