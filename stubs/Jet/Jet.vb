@@ -55,7 +55,6 @@ Namespace ADODB
     End Class
 
     Public Class Parameter
-        Public Property Name As String
         Public Property Value As Object
     End Class
 
@@ -73,7 +72,7 @@ Namespace ADODB
 
         Public Function CreateParameter(name As String, type As DataTypeEnum, direction As ParameterDirectionEnum,
                                         size As Integer, value As Object) As Parameter
-            Return New Parameter With {.Name = name, .Value = value}
+            Return New Parameter With {.Value = value}
         End Function
     End Class
 
@@ -215,11 +214,6 @@ Namespace ADODB
         Public Sub MoveNext()
             Update()
             If Not EOF Then position += 1
-        End Sub
-
-        Public Sub MoveFirst()
-            Update()
-            position = 0
         End Sub
 
         Public Sub AddNew(Optional fieldName As String = Nothing, Optional value As Object = Nothing)
