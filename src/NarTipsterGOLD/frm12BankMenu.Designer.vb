@@ -41,13 +41,13 @@ Partial Class frm12BankMenu
         Me.Button3.Name = "Button3"
         Me.Button3.Size = New System.Drawing.Size(150, 26)
         Me.Button3.TabIndex = 1
-        Me.Button3.Text = "保存"
+        Me.Button3.Text = "読込"
         '
         'frm12BankMenu
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(8.0!, 15.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(430, 60)
+        Me.ClientSize = New System.Drawing.Size(430, 630)
         Me.Controls.Add(Me.Button3)
         Me.Controls.Add(Me.TextBox1)
         Me.Name = "frm12BankMenu"

@@ -77,21 +77,33 @@ End Class
 
 Public Class ResultTests
     <Fact>
-    Public Sub TheResultsAreReadAndShownBeforeTheMakersPostingStep()
+    Public Sub TheResultsAreReadShownAndPutOnTheClipboard()
+        Const saved = "C:\VB\Shop\TwitterZenba\レース結果Icon.jpeg"
         Ui.Run(Sub()
                    Dim main = My.MyProject.Forms.frm00Main
                    main.Show()
                    Assert.True(funRaceRead("大井", #12/10/2026#, 1))
                    main.TabMain.SelectedTab = CType(main.Button5.Parent, TabPage)
-                   ' The last step posts to Twitter from the maker's files under C:\VB\Shop, which
-                   ' no user's machine has.
-                   Assert.ThrowsAny(Of Exception)(Sub() main.Button5.PerformClick())
+                   Using blank As New Bitmap(10, 10)
+                       blank.Save(saved, Imaging.ImageFormat.Jpeg)
+                   End Using
+                   Ui.Messages.Clear()
+                   main.Button5.PerformClick()
+                   Assert.Empty(Ui.Messages)
                    Assert.Equal("2着", main.gridKyoSeiseki(0, 2).Value)
                    Assert.Equal("2番", main.gridKyoSeiseki(2, 2).Value)
                    Assert.Equal("サンプルアオ", main.gridKyoSeiseki(3, 2).Value)
                    Assert.Equal(1, U_cyaku(4, 0))
                    Assert.Equal("260円", main.gridKextukaOdds(1, 0).Value)
                    Assert.Equal("3,250円", main.gridKextukaOdds(1, 1).Value)
+                   Using image As New Bitmap(saved)
+                       Assert.Equal(1200, image.Width)
+                   End Using
+                   Assert.True(My.MyProject.Forms.frm09Debug.Visible)
+                   Dim text = Clipboard.GetText()
+                   Assert.Contains("大井競馬 1R", text)
+                   Assert.Contains("https://note.com/sample_tipster/n/n261210", text)
+                   Assert.Equal("完了！クリップボードへ出力済み", main.StatusLabel1.Text)
                End Sub)
     End Sub
 End Class

@@ -1,7 +1,6 @@
 Public Class BankTests
     <Fact>
     Public Sub TheDaysBankRacesAreListedAndAChosenMemoIsSaved()
-        Ui.MakeDb("/VB/NarTipsterGOLD/DB/Rana.mdb", "src/Data/Rana.sql", "stubs/data/Rana.sql")
         Ui.Run(Sub()
                    Dim bank = My.MyProject.Forms.frm12BankMenu
                    bank.Show()

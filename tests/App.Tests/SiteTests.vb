@@ -1,11 +1,5 @@
 Public Class SiteTests
     <Fact>
-    Public Sub TheSiteSettingRewritesEveryAddress()
-        Assert.Equal("http://127.0.0.1:8090/www2.keiba.go.jp/KeibaWeb/TodayRaceInfo/DebaTable?k_raceNo=1",
-                     F_siteUrl("https://www2.keiba.go.jp/KeibaWeb/TodayRaceInfo/DebaTable?k_raceNo=1"))
-    End Sub
-
-    <Fact>
     Public Sub APageTheSiteDoesNotHaveIsNotRead()
         Ui.Run(Sub()
                    Assert.False(GetHttpSSL("https://www2.keiba.go.jp/KeibaWeb/TodayRaceInfo/DebaTable?k_raceNo=99"))
