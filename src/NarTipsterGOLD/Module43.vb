@@ -610,8 +610,7 @@ Read_kekka_Exit:
             frm00Main.gridKyoSeiseki.Item(5, hh).Value = Format(anaRentaiRitu(cyaku(hh)), "##0%")
             frm00Main.gridKyoSeiseki.Item(6, 0).Value = "人気"
         Next
-        ' Mono sizes AllCells columns when the mode is set, not when the values arrive.
-        frm00Main.gridKyoSeiseki.AutoResizeColumns()
+        Call subFitGrid(frm00Main.gridKyoSeiseki)
 
         ' A tansyo of 0 means the web read failed to get the payouts, so the five payouts are read
         ' from the database row for R_code. The drive letter comes from the first character of
@@ -680,7 +679,7 @@ Read_kekka_Exit:
         frm00Main.gridKextukaOdds.Item(1, 3).Value = Format(sanrenhuku, "#,###") + "円"
         frm00Main.gridKextukaOdds.Item(0, 4).Value = "三連単"
         frm00Main.gridKextukaOdds.Item(1, 4).Value = Format(sanrentan, "#,###") + "円"
-        frm00Main.gridKextukaOdds.AutoResizeColumns()
+        Call subFitGrid(frm00Main.gridKextukaOdds)
 
         ' When booOut is False, the verification grid comes back and booInsta is cleared. When it
         ' is True, booInsta stays True and the grid stays hidden.
@@ -695,6 +694,16 @@ Read_kekka_Exit:
         End If
 
 
+    End Sub
+    ''' <summary>
+    ''' Mono sizes AllCells columns only when the mode is set, keeps rows 20 high whatever the font,
+    ''' and draws no text that does not fit: the grid is fitted to its values here.
+    ''' </summary>
+    Private Sub subFitGrid(dg As DataGridView)
+        dg.AutoResizeColumns()
+        For Each row As DataGridViewRow In dg.Rows
+            row.Height = dg.DefaultCellStyle.Font.Height + 6
+        Next
     End Sub
     ''' <summary>
     ''' ".jpg" is appended to strFileName, and the whole form area is captured.

@@ -96,7 +96,10 @@ Public Class ResultTests
                    Assert.Equal(1, U_cyaku(4, 0))
                    Assert.Equal("260円", main.gridKextukaOdds(1, 0).Value)
                    Assert.Equal("3,250円", main.gridKextukaOdds(1, 1).Value)
-                   Assert.True(main.gridKyoSeiseki.Columns(3).Width > 50 AndAlso main.gridKextukaOdds.Columns(1).Width > 50)
+                   ' Wide and high enough for their text, which Mono draws only where it fits.
+                   For Each grid In {main.gridKyoSeiseki, main.gridKextukaOdds}
+                       Assert.True(grid.Columns(0).Width > 20 AndAlso grid.Rows(1).Height > grid.DefaultCellStyle.Font.Height)
+                   Next
                    Using image As New Bitmap(saved)
                        Assert.Equal(1200, image.Width)
                    End Using
