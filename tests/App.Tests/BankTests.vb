@@ -5,6 +5,7 @@ Public Class BankTests
                    Dim bank = My.MyProject.Forms.frm12BankMenu
                    bank.Show()
                    Assert.Equal(19, bank.buttBankRace.Length)
+                   Assert.True(bank.buttBankRace(18).Bottom <= bank.ClientSize.Height AndAlso bank.comboBankMemo(18).Right <= bank.ClientSize.Width)
                    bank.TextBox1.Text = "2026/12/10"
                    bank.Button3.PerformClick()
                    ' Bank01 only, the earliest start first.
