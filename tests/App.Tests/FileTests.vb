@@ -90,19 +90,10 @@ Public Class FileTests
 
     <Fact>
     Public Sub AdminModeFollowsTheIdFileBesideTheProgram()
-        Dim id = Path.Combine(F_myPath(), "00kanri.id")
-        Try
-            Ui.Run(Sub() My.MyProject.Forms.frm00Main.Show())
-            File.WriteAllText(id, "")
-            Ui.Run(Sub()
-                       subKanri()
-                       Assert.True(booKanri)
-                       Assert.True(My.MyProject.Forms.frm00Main.butKanri.Visible)
-                   End Sub)
-        Finally
-            File.Delete(id)
-            Ui.Run(Sub() subKanri())
-        End Try
+        Ui.InAdminMode(Sub()
+                           Assert.True(booKanri)
+                           Assert.True(My.MyProject.Forms.frm00Main.butKanri.Visible)
+                       End Sub)
         Assert.False(booKanri)
     End Sub
 End Class

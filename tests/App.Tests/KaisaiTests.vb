@@ -48,43 +48,34 @@ Public Class KaisaiTests
 
     <Fact>
     Public Sub InAdminModeTheListReadsAJraRaceFromTheDatabase()
-        Dim id = Path.Combine(F_myPath(), "00kanri.id")
-        Try
-            Ui.Run(Sub() My.MyProject.Forms.frm00Main.Show())
-            File.WriteAllText(id, "")
-            Ui.Run(Sub()
-                       subKanri()
-                       subKaisaiRead02()
-                       Dim kaisai = My.MyProject.Forms.frm01Kaisai
-                       Assert.True(kaisai.CheckBox1.Checked)
-                       For n = 1 To 1000
-                           If kaisai.Label1.Text.StartsWith("2026/12/10") Then Exit For
-                           kaisai.butZenzitu.PerformClick()
-                       Next
-                       Ui.Messages.Clear()
-                       ClickCell(kaisai.DataGridView1, 1, 0)
-                       Assert.Empty(Ui.Messages)
-                       Assert.Equal("Ｊ東京26121001", R_code)
-                       Assert.Equal({"ジェイサンプル", "ジェイテスト", "ジェイモデル", "ジェイデータ"}, U_name.Skip(1).Take(R_tousuu))
-                       Assert.Equal("牝4", U_seirei(2))
-                       Assert.Equal(55.0!, U_hutan(2, 0))
-                       ' ジェイサンプル's latest run, Ｊ東京 2026/11/22 race 11, in 1:34.5, last 3F from NAR_data.dat.
-                       Assert.Equal(#11/22/2026#, U_date(1, 1))
-                       Assert.Equal("Ｊ東京", U_zyo(1, 1))
-                       Assert.Equal(94.5!, U_time(1, 1))
-                       Assert.Equal(33.1!, U_3f(1, 1))
-                       Assert.Equal("Ｊ京都", U_zyo(1, 2))
-                       Assert.Equal(1800, U_kyori(1, 2))
-                       Assert.Equal({9, 5, 9, 4}, {U_tuka(1, 1, 1), U_tuka(1, 2, 1), U_tuka(1, 3, 1), U_tuka(1, 4, 1)})
-                       For i = 1 To R_tousuu
-                           Assert.NotEqual(0.0!, U_sisuu(i, 1))
-                           Assert.NotEqual(0.0!, anaSisuuLast(i))
-                       Next
-                       Assert.Equal("読込完了！", My.MyProject.Forms.frm00Main.StatusLabel1.Text)
-                   End Sub)
-        Finally
-            File.Delete(id)
-            Ui.Run(Sub() subKanri())
-        End Try
+        Ui.InAdminMode(Sub()
+                           subKaisaiRead02()
+                           Dim kaisai = My.MyProject.Forms.frm01Kaisai
+                           Assert.True(kaisai.CheckBox1.Checked)
+                           For n = 1 To 1000
+                               If kaisai.Label1.Text.StartsWith("2026/12/10") Then Exit For
+                               kaisai.butZenzitu.PerformClick()
+                           Next
+                           Ui.Messages.Clear()
+                           ClickCell(kaisai.DataGridView1, 1, 0)
+                           Assert.Empty(Ui.Messages)
+                           Assert.Equal("Ｊ東京26121001", R_code)
+                           Assert.Equal({"ジェイサンプル", "ジェイテスト", "ジェイモデル", "ジェイデータ"}, U_name.Skip(1).Take(R_tousuu))
+                           Assert.Equal("牝4", U_seirei(2))
+                           Assert.Equal(55.0!, U_hutan(2, 0))
+                           ' ジェイサンプル's latest run, Ｊ東京 2026/11/22 race 11, in 1:34.5, last 3F from NAR_data.dat.
+                           Assert.Equal(#11/22/2026#, U_date(1, 1))
+                           Assert.Equal("Ｊ東京", U_zyo(1, 1))
+                           Assert.Equal(94.5!, U_time(1, 1))
+                           Assert.Equal(33.1!, U_3f(1, 1))
+                           Assert.Equal("Ｊ京都", U_zyo(1, 2))
+                           Assert.Equal(1800, U_kyori(1, 2))
+                           Assert.Equal({9, 5, 9, 4}, {U_tuka(1, 1, 1), U_tuka(1, 2, 1), U_tuka(1, 3, 1), U_tuka(1, 4, 1)})
+                           For i = 1 To R_tousuu
+                               Assert.NotEqual(0.0!, U_sisuu(i, 1))
+                               Assert.NotEqual(0.0!, anaSisuuLast(i))
+                           Next
+                           Assert.Equal("読込完了！", My.MyProject.Forms.frm00Main.StatusLabel1.Text)
+                       End Sub)
     End Sub
 End Class

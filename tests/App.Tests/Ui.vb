@@ -44,6 +44,22 @@ Public Module Ui
         End Using
     End Sub
 
+    ''' <summary>Runs body in admin mode, which an empty 00kanri.id beside the program turns on.</summary>
+    Public Sub InAdminMode(body As Action)
+        Dim id = Path.Combine(F_myPath(), "00kanri.id")
+        Try
+            Run(Sub() My.MyProject.Forms.frm00Main.Show())
+            IO.File.WriteAllText(id, "")
+            Run(Sub()
+                    subKanri()
+                    body()
+                End Sub)
+        Finally
+            IO.File.Delete(id)
+            Run(Sub() subKanri())
+        End Try
+    End Sub
+
     Public Sub Run(body As Action)
         SyncLock work
             If uiThread Is Nothing Then Start()
