@@ -1444,7 +1444,7 @@ Partial Class frm00Main
         Me.Button5.Location = New System.Drawing.Point(4, 6)
         Me.Button5.Margin = New System.Windows.Forms.Padding(2)
         Me.Button5.Name = "Button5"
-        Me.Button5.Size = New System.Drawing.Size(111, 18)
+        Me.Button5.Size = New System.Drawing.Size(111, 22)
         Me.Button5.TabIndex = 3
         Me.Button5.Text = "結果速報読込"
         Me.Button5.UseVisualStyleBackColor = True
