@@ -6,6 +6,17 @@ Public Class KaisaiTests
         GetType(DataGridView).GetMethod("OnCellContentClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grid, {New DataGridViewCellEventArgs(column, row)})
     End Sub
 
+    ''' <summary>Opens the meetings list and steps back with 前日 to the sample day, 2026/12/10.</summary>
+    Private Shared Function OpenAtTheSampleDay() As frm01Kaisai
+        subKaisaiRead02()
+        Dim kaisai = My.MyProject.Forms.frm01Kaisai
+        For n = 1 To 1000
+            If kaisai.Label1.Text.StartsWith("2026/12/10") Then Exit For
+            kaisai.butZenzitu.PerformClick()
+        Next
+        Return kaisai
+    End Function
+
     <Fact>
     Public Sub TheMeetingsOfTodayAndTomorrowComeFromTheGoldInfoFile()
         Ui.Run(Sub()
@@ -26,12 +37,7 @@ Public Class KaisaiTests
     Public Sub ThePreviousDaysButtonWalksBackToASampleDayAndAClickReadsTheRace()
         Ui.Run(Sub()
                    My.MyProject.Forms.frm00Main.Show()
-                   subKaisaiRead02()
-                   Dim kaisai = My.MyProject.Forms.frm01Kaisai
-                   For n = 1 To 1000
-                       If kaisai.Label1.Text.StartsWith("2026/12/10") Then Exit For
-                       kaisai.butZenzitu.PerformClick()
-                   Next
+                   Dim kaisai = OpenAtTheSampleDay()
                    Assert.Equal("2026/12/10(木)", kaisai.Label1.Text)
                    Assert.Equal("2026/12/11(金)", kaisai.Label2.Text)
                    Assert.Equal("名古屋", CStr(kaisai.gridYokuzitu(0, 1).Value).Trim())
@@ -49,13 +55,8 @@ Public Class KaisaiTests
     <Fact>
     Public Sub InAdminModeTheListReadsAJraRaceFromTheDatabase()
         Ui.InAdminMode(Sub()
-                           subKaisaiRead02()
-                           Dim kaisai = My.MyProject.Forms.frm01Kaisai
+                           Dim kaisai = OpenAtTheSampleDay()
                            Assert.True(kaisai.CheckBox1.Checked)
-                           For n = 1 To 1000
-                               If kaisai.Label1.Text.StartsWith("2026/12/10") Then Exit For
-                               kaisai.butZenzitu.PerformClick()
-                           Next
                            Ui.Messages.Clear()
                            ClickCell(kaisai.DataGridView1, 1, 0)
                            Assert.Empty(Ui.Messages)
