@@ -79,7 +79,7 @@ Public Class ResultTests
     <Fact>
     Public Sub TheResultsAreReadShownAndPutOnTheClipboard()
         Const saved = "C:\VB\Shop\TwitterZenba\レース結果Icon.jpeg"
-        Ui.Run(Sub()
+        InThePostFolder(Sub()
                    Dim main = My.MyProject.Forms.frm00Main
                    main.Show()
                    Assert.True(funRaceRead("大井", #12/10/2026#, 1))
@@ -108,6 +108,47 @@ Public Class ResultTests
                    Assert.Contains("大井競馬 1R", text)
                    Assert.Contains("https://note.com/sample_tipster/n/n261210", text)
                    Assert.Equal("完了！クリップボードへ出力済み", main.StatusLabel1.Text)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub PayoutsTheSiteLacksAreReadFromTheRaceDataFile()
+        InThePostFolder(Sub()
+                   Dim main = My.MyProject.Forms.frm00Main
+                   main.Show()
+                   Assert.True(funRaceRead("園田", #12/10/2026#, 1))
+                   main.TabMain.SelectedTab = CType(main.Button5.Parent, TabPage)
+                   main.Button5.PerformClick()
+                   Assert.Equal("480円", main.gridKextukaOdds(1, 0).Value)
+                   Assert.Equal("18,450円", main.gridKextukaOdds(1, 4).Value)
+                   Assert.Equal("完了！クリップボードへ出力済み", main.StatusLabel1.Text)
+                   ' A race the file has no row for keeps going without payouts.
+                   subJraRaceReadStart("Ｊ東京", #12/10/2026#, 1)
+                   Assert.Equal("Ｊ東京26121001", R_code)
+                   main.Button5.PerformClick()
+                   Assert.Equal("完了！クリップボードへ出力済み", main.StatusLabel1.Text)
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Runs body on the UI thread from a folder of its own, holding the results post's templates as
+    ''' the README places them: System.Drawing reads C:\VB\... as one file name, StreamReader as
+    ''' folders C:/VB/... Mono's file dialogs, which make thumbnails of the images in their folder
+    ''' and can deadlock doing so, open in the data folder and never here.
+    ''' </summary>
+    Private Sub InThePostFolder(body As Action)
+        Ui.Run(Sub()
+                   Directory.SetCurrentDirectory(Directory.CreateDirectory(Path.Combine(Ui.DataFolder, "post")).FullName)
+                   Try
+                       Using template As New Bitmap(Repo("src/Data/Twittre投稿NarTipster/アイコン元船橋ナイター.jpeg"))
+                           template.Save("C:\VB\Shop\motoTxt\Twittre投稿NarTipster\アイコン元船橋ナイター.jpeg", Imaging.ImageFormat.Jpeg)
+                       End Using
+                       Directory.CreateDirectory("C:/VB/Shop/motoTxt/Twittre投稿NarTipster")
+                       IO.File.Copy(Repo("src/Data/Twittre投稿NarTipster/当日投稿-競争結果.txt"), "C:/VB/Shop/motoTxt/Twittre投稿NarTipster/当日投稿-競争結果.txt", True)
+                       body()
+                   Finally
+                       Directory.SetCurrentDirectory(Ui.DataFolder)
+                   End Try
                End Sub)
     End Sub
 End Class

@@ -88,14 +88,7 @@ Public Module Ui
         MakeDb("/VB/NarTipsterGOLD/DB/Rana.mdb", "src/Data/Rana.sql", "stubs/data/Rana.sql")
         MakeDb("/VB/NarTipsterGOLD/DB/JraVanDbNew.mdb", "src/Data/JraVanDbNew.sql", "stubs/data/JraVanDbNew.sql")
         MakeDb("/VB/NarTipsterGOLD/DB/NAR_data.dat", "src/Data/NAR_data.sql", "stubs/data/NAR_data.sql")
-        ' The results post's templates, started from the data folder as the README starts from the
-        ' repo: System.Drawing reads C:\VB\... as one file name, StreamReader as folders C:/VB/...
         Directory.SetCurrentDirectory(DataFolder)
-        Using template As New Bitmap(Repo("src/Data/Twittre投稿NarTipster/アイコン元船橋ナイター.jpeg"))
-            template.Save("C:\VB\Shop\motoTxt\Twittre投稿NarTipster\アイコン元船橋ナイター.jpeg", Imaging.ImageFormat.Jpeg)
-        End Using
-        Directory.CreateDirectory("C:/VB/Shop/motoTxt/Twittre投稿NarTipster")
-        IO.File.Copy(Repo("src/Data/Twittre投稿NarTipster/当日投稿-競争結果.txt"), "C:/VB/Shop/motoTxt/Twittre投稿NarTipster/当日投稿-競争結果.txt", True)
         Dim site As New Thread(Sub() Global.Site.Main({"http://127.0.0.1:8090/", Repo("stubs/Site/pages")})) With {.IsBackground = True}
         site.Start()
         uiThread = New Thread(AddressOf RunLoop) With {.IsBackground = True}
