@@ -1,6 +1,6 @@
 Public Class AnalysisTests
     ''' <summary>Clicks a button as a user does: on its own tab.</summary>
-    Private Shared Sub Click(button As Button)
+    Friend Shared Sub Click(button As Button)
         Dim page As Control = button
         Do Until TypeOf page Is TabPage
             page = page.Parent
@@ -83,12 +83,11 @@ Public Class ResultTests
                    Dim main = My.MyProject.Forms.frm00Main
                    main.Show()
                    Assert.True(funRaceRead("大井", #12/10/2026#, 1))
-                   main.TabMain.SelectedTab = CType(main.Button5.Parent, TabPage)
                    Using blank As New Bitmap(10, 10)
                        blank.Save(saved, Imaging.ImageFormat.Jpeg)
                    End Using
                    Ui.Messages.Clear()
-                   main.Button5.PerformClick()
+                   AnalysisTests.Click(main.Button5)
                    Assert.Empty(Ui.Messages)
                    Assert.Equal("2着", main.gridKyoSeiseki(0, 2).Value)
                    Assert.Equal("2番", main.gridKyoSeiseki(2, 2).Value)
@@ -117,8 +116,7 @@ Public Class ResultTests
                    Dim main = My.MyProject.Forms.frm00Main
                    main.Show()
                    Assert.True(funRaceRead("園田", #12/10/2026#, 1))
-                   main.TabMain.SelectedTab = CType(main.Button5.Parent, TabPage)
-                   main.Button5.PerformClick()
+                   AnalysisTests.Click(main.Button5)
                    Assert.Equal("480円", main.gridKextukaOdds(1, 0).Value)
                    Assert.Equal("18,450円", main.gridKextukaOdds(1, 4).Value)
                    Assert.Equal("完了！クリップボードへ出力済み", main.StatusLabel1.Text)
