@@ -634,12 +634,6 @@ Read_kekka_Exit:
                 umatan = CInt(rs1("R_umatan").Value)
                 sanrenhuku = CInt(rs1("R_3huku").Value)
                 sanrentan = CInt(rs1("R_3tan").Value)
-            Else
-                rs1.Close()
-                dbCon01.Close()
-                ' Returning here skips the restore at the end, so butKanri and Button5 stay hidden
-                ' and booInsta stays True.
-                Exit Sub
             End If
 
             rs1.Close()

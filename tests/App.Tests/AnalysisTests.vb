@@ -120,10 +120,12 @@ Public Class ResultTests
                    Assert.Equal("480円", main.gridKextukaOdds(1, 0).Value)
                    Assert.Equal("18,450円", main.gridKextukaOdds(1, 4).Value)
                    Assert.Equal("完了！クリップボードへ出力済み", main.StatusLabel1.Text)
-                   ' A race the file has no row for keeps going without payouts.
+                   ' A race the file has no row for goes on with its payouts at 0, and the button comes back.
                    subJraRaceReadStart("Ｊ東京", #12/10/2026#, 1)
                    Assert.Equal("Ｊ東京26121001", R_code)
-                   main.Button5.PerformClick()
+                   AnalysisTests.Click(main.Button5)
+                   Assert.Equal("円", main.gridKextukaOdds(1, 0).Value)
+                   Assert.True(main.Button5.Visible)
                    Assert.Equal("完了！クリップボードへ出力済み", main.StatusLabel1.Text)
                End Sub)
     End Sub
