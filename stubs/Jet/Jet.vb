@@ -30,6 +30,17 @@ Namespace ADODB
         adParamInput = 1
     End Enum
 
+    Public Enum ObjectStateEnum
+        adStateClosed = 0
+        adStateOpen = 1
+    End Enum
+
+    Public Enum EditModeEnum
+        adEditNone = 0
+        adEditInProgress = 1
+        adEditAdd = 2
+    End Enum
+
     Public Class Connection
         Public Property ConnectionString As String
         Public Property CommandTimeout As Integer = 30
@@ -44,6 +55,12 @@ Namespace ADODB
             If Db IsNot Nothing Then Db.Dispose()
             Db = Nothing
         End Sub
+
+        Public ReadOnly Property State As ObjectStateEnum
+            Get
+                Return If(Db Is Nothing, ObjectStateEnum.adStateClosed, ObjectStateEnum.adStateOpen)
+            End Get
+        End Property
 
         Public Sub BeginTrans()
             JetSql.Run(Db, "BEGIN", Nothing)
@@ -185,6 +202,29 @@ Namespace ADODB
         Public Sub Close()
             Table = Nothing
             adding = Nothing
+        End Sub
+
+        Public ReadOnly Property State As ObjectStateEnum
+            Get
+                Return If(Table Is Nothing, ObjectStateEnum.adStateClosed, ObjectStateEnum.adStateOpen)
+            End Get
+        End Property
+
+        Public ReadOnly Property EditMode As EditModeEnum
+            Get
+                If adding IsNot Nothing Then Return EditModeEnum.adEditAdd
+                If EOF OrElse BOF OrElse Table.Rows(position).RowState = DataRowState.Unchanged Then Return EditModeEnum.adEditNone
+                Return EditModeEnum.adEditInProgress
+            End Get
+        End Property
+
+        ''' <summary>Drops the new record or the changes to the current one.</summary>
+        Public Sub CancelUpdate()
+            If adding IsNot Nothing Then
+                adding = Nothing
+            ElseIf Not (EOF OrElse BOF) Then
+                Table.Rows(position).RejectChanges()
+            End If
         End Sub
 
         Friend Function CurrentRow() As DataRow
