@@ -269,7 +269,7 @@ Module Mod_06_03Yosou_New03
                     ' 150. Only races under 180 days old pass, so each weight is at least 1 and
                     ' the divisor in the average is positive.
                     yuukouKikanSum = yuukouKikanSum + kikan - DateDiff(DateInterval.Day, U_date(i, e), R_date)
-                    yuukouSisuuSum = yuukouSisuuSum + sisuuFix * yuukouKikanSum
+                    yuukouSisuuSum = yuukouSisuuSum + sisuuFix * (kikan - DateDiff(DateInterval.Day, U_date(i, e), R_date))
 
                 End If
 

@@ -15,6 +15,8 @@ Public Class RaceTests
                    For i = 1 To R_tousuu
                        Assert.NotEqual(0.0!, anaSisuuLast(i))
                        Assert.NotEqual(0.0!, U_sisuu(i, 1))
+                       ' The recency-weighted mean of the recent runs lies within their range.
+                       Assert.InRange(kin5Ave(i, 0), 1.0!, kin5Max(i, 0))
                    Next
                    Assert.Equal("読込完了！", main.StatusLabel1.Text)
                    Assert.NotNull(main.Picture1.Image)
