@@ -110,13 +110,12 @@ Module Mod_06_03Yosou_New05
                             ' count, e.g. 1200 to 1800 m for a 1500 m race.
                             intCount = intCount + 1
                             '５走までのデータ読込み
-                            If intCount < 5 Then
+                            If intCount <= 5 Then
                                 '該当馬の成績
                                 anaWork(intI, intCount) = Module2.U_sisuu02(intI, intK)
                             Else
-                                ' Slots 1 to 4 are filled, and the fifth matching run ends the
-                                ' scan. Slot 5 keeps -100, so depth 5 uses the same runs as depth
-                                ' 4.
+                                ' Slots 1 to 5 are filled, and the sixth matching run ends the
+                                ' scan.
                                 Exit For
                             End If
                         End If
@@ -697,7 +696,7 @@ Module Mod_06_03Yosou_New05
         Dim sngHosei As Single
 
         For intI = 1 To Module2.R_tousuu
-            ' Horses without a figure are not written here.
+            ' Horses without a figure get 0 here.
             If anaAll(intI) <> 0 Then
                 sngHosei = 0
                 ' A weight of 0 leaves the figure uncorrected.
@@ -709,6 +708,8 @@ Module Mod_06_03Yosou_New05
                     sngHosei = (55 - Module2.U_hutan(intI, 0)) * 0.5
                 End If
                 anaAllKinryoCor(intI) = anaAll(intI) + sngHosei
+            Else
+                anaAllKinryoCor(intI) = 0
             End If
         Next
 
@@ -952,8 +953,12 @@ Module Mod_06_03Yosou_New05
                 sngSum = sngSum + anaWork01(intI)
             End If
         Next
-        ' With no figure at all, nothing below runs.
+        ' With no figure at all, scores and order are cleared and nothing below runs.
         If intVar = 0 Then
+            For intI = 1 To Module2.R_tousuu
+                anaHensaChi(intI) = 0
+                zyuniHensaChi(intI) = 0
+            Next
             Exit Sub
         End If
         sngIave = sngSum / intVar
@@ -994,7 +999,11 @@ Module Mod_06_03Yosou_New05
             If anaWork01(intI) <> 0 Then
                 ' Example: a mean of 50, a deviation of 5 and a figure of 57.5 give 7.5 * 10 / 5 +
                 ' 50 = 65. Horses without a figure keep 0, which later steps treat as no value.
-                anaHensaChi(intI) = anaWork02(intI) * 10 / sngTotal + 50
+                If sngTotal > 0 Then
+                    anaHensaChi(intI) = anaWork02(intI) * 10 / sngTotal + 50
+                Else
+                    anaHensaChi(intI) = 50
+                End If
             End If
         Next
 
