@@ -136,10 +136,13 @@ Module Mod_11_05ZyunkaiTwitterAuto
         Dim idxTit As String
 
         memBMP = New Bitmap("C:\VB\SisuuCal\Bank\Twitter投稿全結果背景02.jpeg")
+        Dim oldImg As Image = frm02Kanri.PictureBox1.Image
         frm02Kanri.PictureBox1.Image = memBMP
 
         ' The copy is a 32bpp bitmap not tied to the file, so Graphics.FromImage can draw on it.
         frm02Kanri.PictureBox1.Image = New Bitmap(memBMP)
+        memBMP.Dispose()
+        If oldImg IsNot Nothing Then oldImg.Dispose()
 
         img = frm02Kanri.PictureBox1.Image
         Dim g As Graphics = Graphics.FromImage(img)
@@ -153,6 +156,7 @@ Module Mod_11_05ZyunkaiTwitterAuto
         g.DrawString(strTitle, strTitleFont, Brushes.DarkBlue, 650, 650)
 
         ' Fields of 17 or more runners use a smaller font; rows stay 32 px apart.
+        idxFont.Dispose()
         If R_tousuu < 17 Then
             idxFont = New Font("HG創英角ｺﾞｼｯｸUB", 25)
         Else
@@ -173,15 +177,19 @@ Module Mod_11_05ZyunkaiTwitterAuto
             End If
         Next t1
 
-        ' An earlier horse gains 0.01 for each later horse equal to it at that moment, so IndexOf
+        ' An earlier scored horse gains 0.01 until it equals no other horse, so IndexOf
         ' can tell them apart. Horses 3 and 7 both at 55.0 leave horse 3 at 55.01.
         For t1 = 1 To R_tousuu - 1
-            For t2 = t1 + 1 To R_tousuu
-                If sosuu2(t1) = sosuu2(t2) Then
+            t2 = 1
+            Do While sosuu2(t1) <> -100 AndAlso t2 <= R_tousuu
+                If t2 <> t1 AndAlso sosuu2(t1) = sosuu2(t2) Then
                     sosuu2(t1) = sosuu2(t1) + 0.01
                     sosuu(t1 - 1) = sosuu(t1 - 1) + 0.01
+                    t2 = 1
+                Else
+                    t2 = t2 + 1
                 End If
-            Next
+            Loop
         Next
 
         Array.Sort(sosuu)
@@ -305,6 +313,11 @@ Module Mod_11_05ZyunkaiTwitterAuto
                 g.DrawString(" ー ", idxFont, Brushes.DarkBlue, xLct, yLct)
             End If
         Next
+
+        g.Dispose()
+        titleFont.Dispose()
+        idxFont.Dispose()
+        strTitleFont.Dispose()
 
         frm02Kanri.PictureBox1.SizeMode = PictureBoxSizeMode.AutoSize
         ' Saves the copy that was drawn on.
