@@ -138,8 +138,8 @@ Module Mod_21_05_FreeItemNewYouTube
                 '-------------------------------------------------
                 strGraphClick(0) = ""
                 ' strGraphClick(0) is rebuilt from scratch, but strGraphClick(1) keeps adding runs
-                ' across clicks. The same non-empty rule for Mid applies.
-                strGraphClick(0) = strGraphClick(0) & Mid(strGraphClick(1), 1, Len(strGraphClick(1)) - 1)
+                ' across clicks. An empty strGraphClick(1) gives an empty prefix.
+                strGraphClick(0) = strGraphClick(0) & Mid(strGraphClick(1), 1, Math.Max(0, Len(strGraphClick(1)) - 1))
                 If frm13YouTubeUmaComent.ComboBox12.Text = "距離不適" Then
                     strGraphClick(0) = strGraphClick(0) & "では指数を落としており"
                 Else
@@ -167,7 +167,7 @@ Module Mod_21_05_FreeItemNewYouTube
             zimakuMoto(ii) = ""
         Next
 
-        Dim strDirectory = "C:\VB\Shop\VideoGraph\" & Format(R_date, "yyMMdd(ddd)") & R_zyo & R_no & "R"
+        Dim strDirectory = "C:\VB\Shop\VideoGraph\" & Format(R_date, "yyMMdd(ddd)") & R_zyo & R_no & "R" & frm08TwitterNew.TextBox4.Text
         Dim iNum As Integer = 0
         '   Read file data. 
         Using sr As New System.IO.StreamReader(strDirectory & "\コメント_全ナレーション.txt", System.Text.Encoding.UTF8)
@@ -204,7 +204,7 @@ Module Mod_21_05_FreeItemNewYouTube
         frm11YouTubeZimaku.TextBox1.Text = zimakuMoto(tarCount + intStep)
         Dim strTax As String
         strTax = Replace(frm11YouTubeZimaku.TextBox1.Text, "■", "")
-        Clipboard.SetText(strTax)
+        If strTax <> "" Then Clipboard.SetText(strTax)
         frm11YouTubeZimaku.TextBox2.Text = zimakuMoto(tarCount + intStep + 1)
         ' The position only advances after both reads succeed.
         tarCount = tarCount + intStep
