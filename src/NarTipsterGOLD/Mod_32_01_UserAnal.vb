@@ -31,10 +31,13 @@ Module Mod_32_01_UserAnal
     Public Sub subUserAnalYouTube(ByVal booTekisei As Boolean)
 
         Dim imgDirt As New System.Drawing.Bitmap("C:\VB\Shop\VideoGraph\ダートコース明.jpg")
+        Dim oldImg As System.Drawing.Image = frm09Debug.PictureBox1.Image
         frm09Debug.PictureBox1.Image = imgDirt
         ' Drawing is done on a new Bitmap copy, because Graphics.FromImage throws for indexed
         ' pixel formats and the copy is a 32-bit ARGB image.
         frm09Debug.PictureBox1.Image = New System.Drawing.Bitmap(imgDirt)
+        If oldImg IsNot Nothing Then oldImg.Dispose()
+        imgDirt.Dispose()
 
         Dim g As Graphics
         g = Graphics.FromImage(frm09Debug.PictureBox1.Image)
@@ -203,6 +206,9 @@ Module Mod_32_01_UserAnal
             Next
 
         Next
+        g.Dispose()
+        bPen.Dispose()
+        fntTop.Dispose()
         frm09Debug.Show()
         frm09Debug.Activate()
     End Sub
@@ -291,6 +297,9 @@ Module Mod_32_01_UserAnal
         For i = 1 To 9
             Omomi(i) = 0.015
         Next
+        ReDim hoseiChi(R_tousuu)
+        ReDim hoseiSisuu(R_tousuu)
+        ReDim userBaken(R_tousuu)
 
         ADO_dbOpen(1, "C:\VB\NarTipsterGOLD\DB\Rana.mdb", "")
         For tarNo As Integer = 1 To R_tousuu
@@ -334,6 +343,7 @@ Module Mod_32_01_UserAnal
 
         For tarNo As Integer = 1 To R_tousuu
             hoseiChi(tarNo) = 0
+            userSirusi(tarNo) = ""
 
             For j As Integer = 1 To 9
                 ' Each rating is multiplied by 0.015. Example: ratings 2, 1 and -1 with six zeros
@@ -383,7 +393,10 @@ Module Mod_32_01_UserAnal
             ' After the ascending sort, index R_tousuu - i holds the i-th highest score. With 10
             ' runners, i = 1 reads index 9.
             If sortZyo(R_tousuu - i) > -100 Then
-                tarZyo(i) = Array.IndexOf(sortTar, sortZyo(R_tousuu - i))
+                tarZyo(i) = Array.IndexOf(sortTar, sortZyo(R_tousuu - i), 1)
+                Do While tarZyo(i) > 0 AndAlso (anaSisuuLast(tarZyo(i)) = 0 OrElse Array.IndexOf(sirusi, tarZyo(i), 1, i - 1) >= 0)
+                    tarZyo(i) = Array.IndexOf(sortTar, sortZyo(R_tousuu - i), tarZyo(i) + 1)
+                Loop
                 sirusi(i) = tarZyo(i)
             End If
         Next i
@@ -874,8 +887,8 @@ Module Mod_32_01_UserAnal
 
 
 
-        ' Ratings 1, 2 and 4 are graded against 1.07, 1.02 and 0.98: above 1.07 gives 2, above
-        ' 1.02 gives 1, below 0.98 gives -1, and anything else gives 0. For example, 1.05 gives 1,
+        ' Ratings 1, 2 and 4 are graded against 1.07, 1.02, 0.98 and 0.93: above 1.07 gives 2, above
+        ' 1.02 gives 1, below 0.93 gives -2, below 0.98 gives -1, and anything else gives 0. For example, 1.05 gives 1,
         ' 1.00 gives 0 and 0.95 gives -1.
         For i As Integer = 1 To 9
             Select Case i
@@ -885,10 +898,10 @@ Module Mod_32_01_UserAnal
                         userTekisei(tarNo, i) = 2
                     ElseIf hyouka > taiTeki Then
                         userTekisei(tarNo, i) = 1
-                    ElseIf hyouka < taihuTeki Then
-                        userTekisei(tarNo, i) = -1
                     ElseIf hyouka < taiFuTeki Then
                         userTekisei(tarNo, i) = -2
+                    ElseIf hyouka < taihuTeki Then
+                        userTekisei(tarNo, i) = -1
                     Else
                         userTekisei(tarNo, i) = 0
                     End If
@@ -898,10 +911,10 @@ Module Mod_32_01_UserAnal
                         userTekisei(tarNo, i) = 2
                     ElseIf hyouka > taiTeki Then
                         userTekisei(tarNo, i) = 1
-                    ElseIf hyouka < taihuTeki Then
-                        userTekisei(tarNo, i) = -1
                     ElseIf hyouka < taiFuTeki Then
                         userTekisei(tarNo, i) = -2
+                    ElseIf hyouka < taihuTeki Then
+                        userTekisei(tarNo, i) = -1
                     Else
                         userTekisei(tarNo, i) = 0
                     End If
@@ -927,18 +940,17 @@ Module Mod_32_01_UserAnal
                         userTekisei(tarNo, i) = 2
                     ElseIf hyouka > taiTeki Then
                         userTekisei(tarNo, i) = 1
-                    ElseIf hyouka < taihuTeki Then
-                        userTekisei(tarNo, i) = -1
                     ElseIf hyouka < taiFuTeki Then
                         userTekisei(tarNo, i) = -2
+                    ElseIf hyouka < taihuTeki Then
+                        userTekisei(tarNo, i) = -1
                     Else
                         userTekisei(tarNo, i) = 0
                     End If
-                ' This branch writes rating 5 for every runner in the race, not only tarNo, so
-                ' each call also replaces rating 5 already loaded from the database for other
-                ' runners.
+                ' This branch writes rating 5 for tarNo only, so rating 5 already loaded from the
+                ' database for other runners is kept.
                 Case 5 '対戦適性
-                    For iR1 As Integer = 1 To R_tousuu
+                    For iR1 As Integer = tarNo To tarNo
                         Dim waruKaisu As Single = 0
                         For iR2 As Integer = 1 To R_tousuu
                             ' Skips the runner itself and any empty rank slot, where zyuniHensaChi
@@ -947,7 +959,8 @@ Module Mod_32_01_UserAnal
                                 ' Each opponent is weighted by R_tousuu minus its rank position,
                                 ' so the opponent ranked 1 counts most and the last-ranked one
                                 ' counts 0. A sai above 1 adds the full weight, a sai of 1 adds
-                                ' half of it, and a negative sai subtracts half.
+                                ' half of it, a sai below -2 subtracts the full weight, and another
+                                ' negative sai subtracts half.
                                 Dim sai As Integer = anaTaisen(iR1, zyuniHensaChi(iR2), 0) - anaTaisen(iR1, zyuniHensaChi(iR2), 1)
                                 If sai > 1 Then
                                     waruKaisu = waruKaisu + (R_tousuu - iR2)
@@ -955,10 +968,10 @@ Module Mod_32_01_UserAnal
                                     waruKaisu = waruKaisu + (R_tousuu - iR2) / 2
                                 ElseIf sai = 0 Then
                                 Else
-                                    If sai < 0 Then
-                                        waruKaisu = waruKaisu - ((R_tousuu - iR2) / 2)
-                                    ElseIf sai < -2 Then
+                                    If sai < -2 Then
                                         waruKaisu = waruKaisu - (R_tousuu - iR2)
+                                    ElseIf sai < 0 Then
+                                        waruKaisu = waruKaisu - ((R_tousuu - iR2) / 2)
                                     End If
                                 End If
                             End If
@@ -972,10 +985,10 @@ Module Mod_32_01_UserAnal
                                 userTekisei(iR1, i) = 2
                             Case Is > 0.5
                                 userTekisei(iR1, i) = 1
-                            Case Is < -0.5
-                                userTekisei(iR1, i) = -1
                             Case Is < -1
                                 userTekisei(iR1, i) = -2
+                            Case Is < -0.5
+                                userTekisei(iR1, i) = -1
                             Case Else
                                 userTekisei(iR1, i) = 0
 
