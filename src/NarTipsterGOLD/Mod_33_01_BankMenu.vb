@@ -79,7 +79,8 @@ Module Mod_33_01_BankMenu
 
         dbRs01.Open(strSQL, dbCon01, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
 
-        Do Until dbRs01.EOF
+        Try
+        Do Until dbRs01.EOF Or R_no >= frm12BankMenu.buttBankRace.Length Or R_no >= frm12BankMenu.comboBankMemo.Length
 
             ' R_no starts at 0, so the first race fills the top slot. There are 19 slots, indexes
             ' 0 to 18.
@@ -89,9 +90,11 @@ Module Mod_33_01_BankMenu
             R_no = R_no + 1
             dbRs01.MoveNext()
         Loop
+        Finally
         dbRs01.Close()
 
         dbCon01.Close()
+        End Try
 
     End Sub
 
