@@ -69,7 +69,7 @@ Module Mod_34_01_YouTubeTextupan
         ' Drops the trailing "、". At least one venue row is needed; with none the length becomes
         ' -1 and Mid raises an error.
         strChangeText02 = Mid(strChangeText02, 1, Len(strChangeText02) - 1)
-        strChangeText = Mid(strChangeText, 1, Len(strChangeText) - 1)
+        strChangeText = Mid(strChangeText, 1, Len(strChangeText) - 2)
 
         ' Only template markers followed by a zero-width space are replaced, so the same words
         ' elsewhere in the template stay as written.
@@ -106,12 +106,15 @@ Module Mod_34_01_YouTubeTextupan
         '画像読込
         Dim bi As Bitmap
 
+        Dim oldImage As Image = frm09Debug.PictureBox1.Image
         bi = New Bitmap("C:\VB\Shop\VideoGraph\ダートコース明.jpg")
 
         frm09Debug.PictureBox1.Image = bi        '画像ロード
         ' Drawing goes onto a copy in memory, not onto the bitmap loaded from the file.
         frm09Debug.PictureBox1.Image = _
                New Bitmap(frm09Debug.PictureBox1.Image)
+        bi.Dispose()
+        If oldImage IsNot Nothing Then oldImage.Dispose()
 
         Dim gr As Graphics =
                Graphics.FromImage(frm09Debug.PictureBox1.Image)
@@ -419,8 +422,12 @@ Module Mod_34_01_YouTubeTextupan
         ' This is the title line above the table, in the larger 40-point font.
         strYoubi = Format(CDate(frm08TwitterNew.ComboBox2.Text), "yyyy/M/d(ddd)")
         strYoubi = strYoubi & " " & Module5.F_nagoyaName(frm08TwitterNew.ComboBox3.Text) & "競馬"
+        font01.Dispose()
         font01 = New Font("HG創英角ｺﾞｼｯｸUB", 40)
         gr.DrawString(strYoubi, font01, Brushes.MidnightBlue, Hba, Wid)
+        font01.Dispose()
+        pn1.Dispose()
+        gr.Dispose()
 
         ' strYouTubeTeppan starts as Nothing, which concatenation treats as an empty string.
         strYouTubeTeppan = strYouTubeTeppan & Module5.F_nagoyaName(frm08TwitterNew.ComboBox3.Text) & "競馬です。" & vbCrLf
