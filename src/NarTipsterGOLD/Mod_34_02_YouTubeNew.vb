@@ -137,9 +137,11 @@ Module Mod_34_02_YouTubeNew
         gggsw.Close()
         ' Opens the written file with its associated program.
         Dim gp As System.Diagnostics.Process = System.Diagnostics.Process.Start(tarnFilew)
+        If gp IsNot Nothing Then gp.Dispose()
 
         ' Opens the race folder itself so the produced files can be reached.
-        System.Diagnostics.Process.Start(tarDirectori)
+        Dim gpDir As System.Diagnostics.Process = System.Diagnostics.Process.Start(tarDirectori)
+        If gpDir IsNot Nothing Then gpDir.Dispose()
 
     End Sub
 
