@@ -145,7 +145,7 @@ Module Mod_34_03_YouTubeNigter
         Next
 
         '新規フォルダに保存
-        stw = New System.IO.StreamWriter(tarDirectori & "\ナレーション.txt", True, System.Text.Encoding.UTF8)
+        stw = New System.IO.StreamWriter(tarDirectori & "\ナレーション.txt", False, System.Text.Encoding.UTF8)
         stw.WriteLine(MainTxt)
         stw.Close()
         p = System.Diagnostics.Process.Start(tarDirectori & "\ナレーション.txt")
@@ -210,7 +210,7 @@ Module Mod_34_03_YouTubeNigter
         Next
 
         '新規フォルダに保存
-        stw = New System.IO.StreamWriter(tarDirectori & "\ナレーション音声合成.txt", True, System.Text.Encoding.UTF8)
+        stw = New System.IO.StreamWriter(tarDirectori & "\ナレーション音声合成.txt", False, System.Text.Encoding.UTF8)
         stw.WriteLine(MainTxt)
         stw.Close()
         p = System.Diagnostics.Process.Start(tarDirectori & "\ナレーション音声合成.txt")
@@ -240,7 +240,7 @@ Module Mod_34_03_YouTubeNigter
         ' Year tags per race, e.g. "#<Main race name>2024" and "#<End race name>2024".
         MainTxt = Replace(MainTxt, "#2022", "#" & RaceName(1) & Format(R_date, "yyyy") & vbCrLf & "#" & RaceName(2) & Format(R_date, "yyyy"))
 
-        stw = New System.IO.StreamWriter(tarDirectori & "\投稿用テキスト.txt", True, System.Text.Encoding.UTF8)
+        stw = New System.IO.StreamWriter(tarDirectori & "\投稿用テキスト.txt", False, System.Text.Encoding.UTF8)
         stw.WriteLine(MainTxt)
         stw.Close()
         p = System.Diagnostics.Process.Start(tarDirectori & "\投稿用テキスト.txt")
