@@ -89,8 +89,8 @@ Module Module10
                 Next
                 If U_zyo(i, k) <> "" Then
                     strSQL = "SELECT * FROM T_baba WHERE S_zyo = '" & Replace(F_convertZyoJRA(U_zyo(i, k)), "'", "''") & "'"
-                    ' This matches on today's surface R_siba, not the past race's surface.
-                    strSQL = strSQL & " AND S_sibaD = " & R_siba
+                    ' This matches on the past race's surface U_siba.
+                    strSQL = strSQL & " AND S_sibaD = " & U_siba(i, k)
                     rs.Open(strSQL, dbCon01, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
                     If rs.RecordCount > 0 Then
                         For l = 1 To 4
