@@ -480,14 +480,14 @@ ErrorHandler:
         Dim cnt As Integer
         Dim total As Single  '決定用の数
 
-        ' The comparison uses U_sisuu but the stored maximum is U_sisuu02. cnt counts how often
+        ' The comparison and the stored maximum both use U_sisuu02. cnt counts how often
         ' the maximum rose, not how many races matched. Since total starts at 0, only positive
         ' indices count.
         For Count = 1 To lngMaxRireki
             If DateDiff(DateInterval.Day, U_date(tarNo, Count), R_date) < tarKikan _
                 And U_sisuu(tarNo, Count) <> 0 And U_date(tarNo, Count) < R_date Then
                 '最高記録を検索する
-                If U_sisuu(tarNo, Count) > total Then
+                If U_sisuu02(tarNo, Count) > total Then
                     'いつもの今日の指数よりも高ければ
                     cnt = cnt + 1
                     total = U_sisuu02(tarNo, Count)
@@ -1044,7 +1044,7 @@ ErrorHandler:
 
                 '　countは元の値に
                 If Count > 1 Then
-                    Count = Count - 1
+                    Count = Count - 2
                 Else
                 End If
 
