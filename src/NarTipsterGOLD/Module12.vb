@@ -28,6 +28,9 @@ Module Module12
         frm10UserAnal.ComboBox1.Text = "通常"
 
         ' The bitmaps are recreated on each draw so they follow the current picture box sizes.
+        g.Dispose() : g2.Dispose()
+        frm00Main.Picture1.Image = Nothing : frm00Main.Picture2.Image = Nothing
+        canvas.Dispose() : canvas2.Dispose()
         canvas = New Bitmap(frm00Main.Picture1.Width, frm00Main.Picture1.Height)
         g = Graphics.FromImage(canvas)
         canvas2 = New Bitmap(frm00Main.Picture2.Width, frm00Main.Picture2.Height)
@@ -43,7 +46,7 @@ Module Module12
         Sy = 13 * SizeScale * 1.2
         If Sy < 13 Then Sy = 13
         Sy02 = 15 * SizeScale * 1.2
-        If Sy < 15 Then Sy = 15
+        If Sy02 < 15 Then Sy02 = 15
 
         sizeKakeritu = 1.3
         frm00Main.PictureDetail.Visible = False
@@ -191,15 +194,18 @@ Module Module12
                         detail = detail & "上り" & vbCrLf
                         detail = detail & Format(U_sisuu3f(U_no, retu), "##0")
                         g.DrawString(detail, fontS, Brushes.Black, 1, 1)
-                        .Image = bmp : Exit For
+                        g.Dispose() : fontS.Dispose()
+                        Dim oldImage As Image = .Image
+                        .Image = bmp
+                        If oldImage IsNot Nothing Then oldImage.Dispose()
+                        Exit For
                     End If
                     .Visible = False
                 End If
             Next
             ' retu is the module field shared with the loop above. When nothing matches, it ends
-            ' at lngMaxRireki + 1, so the box is moved and shown only after Exit For on an index
-            ' below lngMaxRireki.
-            If retu < lngMaxRireki Then
+            ' at lngMaxRireki + 1, so the box is moved and shown only after Exit For.
+            If retu <= lngMaxRireki Then
                 .Location = New Point(X + frm00Main.Picture1.Location.X, Y + frm00Main.Picture1.Location.Y)
                 .Visible = True
             End If
@@ -505,8 +511,8 @@ Err_Renamed:
         If sizeKakeritu2 < 10 Then sizeKakeritu2 = 10
         For retu = 0 To lngMaxRireki
             If U_zyo(U_no, retu) <> "" Then
-                ' Only races with a speed rating get a position marker.
-                If U_sisuu(U_no, retu) <> 0 Then
+                ' Only races with a speed rating and a first-corner position get a position marker.
+                If U_sisuu(U_no, retu) <> 0 And U_tuka(U_no, 1, retu) > 0 Then
                     X1 = Sx + Gw * (1 + (DateDiff(DateInterval.Day, R_date, U_date(U_no, retu)) - GraphShift) / tarKikan)
                     ' Positions 1-9 step down 5 per place from the top; 10 and beyond are all
                     ' parked at the midline (50).
@@ -966,8 +972,8 @@ Err_Renamed:
             ' The last label sits 10 further left than the others when GraphShift is 0, and 10
             ' further right otherwise.
             X1 = Sx + Gw / retu * gyo - 10 - growth : Y1 = Sy + Gh + 5
-            ' Label dates start at R_date - tarKikan - GraphShift + 15 and step by 70 days.
-            g.DrawString(Format(R_date.AddDays(-1 * tarKikan + 70 * gyo - GraphShift + 15), "M/d"), f, Brushes.Black, X1, Y1)
+            ' Label dates start at R_date - tarKikan + GraphShift + 15 and step by 70 days.
+            g.DrawString(Format(R_date.AddDays(-1 * tarKikan + 70 * gyo + GraphShift + 15), "M/d"), f, Brushes.Black, X1, Y1)
         Next
 
         '基本指数線
