@@ -43,6 +43,8 @@ Module Module13
             frm00Main.DataGridView1(0, i).Value = U_waku(i, 0)
             frm00Main.DataGridView1(0, i).Style.Alignment = DataGridViewContentAlignment.MiddleCenter
             ' Gate 1, and any value outside 2 to 8, keeps the default cell colours.
+            frm00Main.DataGridView1(0, i).Style.BackColor = Color.Empty
+            frm00Main.DataGridView1(0, i).Style.ForeColor = Color.Empty
             Select Case U_waku(i, 0)
                 Case 1
                 Case 2 '黒
@@ -72,7 +74,7 @@ Module Module13
             frm00Main.DataGridView1(2, i).Style.WrapMode = DataGridViewTriState.[False]
             frm00Main.DataGridView1(3, i).Value = U_name(i)
             frm00Main.DataGridView1(3, i).Style.Font = New Font("MSゴシック", szFont, FontStyle.Bold)
-            frm00Main.DataGridView1(3, i).Style.Font = New Font("MSゴシック", szFont, FontStyle.Underline)
+            frm00Main.DataGridView1(3, i).Style.Font = New Font("MSゴシック", szFont, FontStyle.Bold Or FontStyle.Underline)
             frm00Main.DataGridView1(3, i).Style.ForeColor = Color.Blue
             frm00Main.DataGridView1(3, i).Style.WrapMode = DataGridViewTriState.False
 
