@@ -31,10 +31,10 @@ Module Module15
             If kyoriNo = 5 Then
                 anaKyori(kyoriNo) = R_kyori
             Else
-                ' Math.Round rounds halves to even. For R_kyori 1400 the nine slots run from 1000
-                ' to 1800 in steps of 100. For 1450, slot 1 is 10.5, which gives 1000, and slot 2
+                ' Math.Round rounds halves away from zero. For R_kyori 1400 the nine slots run from 1000
+                ' to 1800 in steps of 100. For 1450, slot 1 is 10.5, which gives 1100, and slot 2
                 ' is 11.5, which gives 1200.
-                anaKyori(kyoriNo) = Math.Round(((R_kyori / 100) + (kyoriNo - 5))) * 100
+                anaKyori(kyoriNo) = Math.Round(((R_kyori / 100) + (kyoriNo - 5)), MidpointRounding.AwayFromZero) * 100
             End If
 
         Next kyoriNo
@@ -281,6 +281,7 @@ nextrirekiLast:
             If tempAveJyouni(R_tousuu - tarNo) > -100 Then
                 tempNumber(tarNo) = Array.IndexOf(tempHurui, tempAveJyouni(R_tousuu - tarNo))
                 tenkaiAgariZyuni(tempNumber(tarNo)) = tarNo
+                tempHurui(tempNumber(tarNo)) = 0
             End If
         Next tarNo
 
