@@ -276,6 +276,7 @@ Module Module18
             For cnt04 = 1 To 12
                 zyunkaiTousuu(cnt04) = 0
             Next
+            zyunkaiOK = 0
             Dim tarZyo1 As String
             If tarZyoAry(cnt01) = "名古屋" Then
                 tarZyo1 = "名古"
@@ -319,7 +320,7 @@ Module Module18
                     If R_tousuu > 9 Then
                         drawAllGraph02(pdfDirectori & "\PDF\出力\graph" & Format(cnt02, "00") & "-2.jpg", 2)
                     End If
-                    ' Holds the last race number read. It is not cleared between venues.
+                    ' Holds the last race number read. It is cleared for each venue.
                     zyunkaiOK = cnt02
                     ' Runner counts are stored by race number, slots 1 to 12, and reset for each
                     ' venue.
@@ -447,25 +448,29 @@ Module Module18
                 Microsoft.VisualBasic.FileIO.UICancelOption.DoNothing)
                 '--　note用アイコン作成（場別）
                 Dim bm As New System.Drawing.Bitmap("C:\VB\Shop\motoTxt\Bank\Note用PDF販売ICON.jpeg")
-                frm02Kanri.PictureBox1.Image = bm
-                frm02Kanri.PictureBox1.Image = New System.Drawing.Bitmap(bm)
+                pSetKanriImage(bm)
+                pSetKanriImage(New System.Drawing.Bitmap(bm))
                 Dim g As Graphics = Graphics.FromImage(frm02Kanri.PictureBox1.Image)
                 Dim fnt As New Font("HG創英角ｺﾞｼｯｸUB", 70)
                 Dim s As String = F_nagoyaName(R_zyo) & "競馬 " & Format(tarDate, "M月d日(ddd)") & vbCrLf
                 s &= "【指数グラフ・能力偏差値 PDF】 "
                 g.DrawString(s, fnt, Brushes.DarkBlue, 10, 220)
+                g.Dispose()
+                fnt.Dispose()
                 frm02Kanri.PictureBox1.SizeMode = PictureBoxSizeMode.AutoSize
                 frm02Kanri.PictureBox1.Image.Save("C:\VB\Shop\TwitterZenba\" & F_nagoyaName(R_zyo) & "-noteIcon.jpeg", ImageFormat.Jpeg)
                 frm02Kanri.PictureBox1.Image.Save("C:\VB\Shop\pdfNar\" & F_nagoyaName(R_zyo) & "-noteIcon.jpeg", ImageFormat.Jpeg)
                 '--　note用アイコン作成（全場）
                 bm = New System.Drawing.Bitmap("C:\VB\Shop\motoTxt\Bank\Note用PDF販売ICON.jpeg")
-                frm02Kanri.PictureBox1.Image = bm
-                frm02Kanri.PictureBox1.Image = New System.Drawing.Bitmap(bm)
+                pSetKanriImage(bm)
+                pSetKanriImage(New System.Drawing.Bitmap(bm))
                 g = Graphics.FromImage(frm02Kanri.PictureBox1.Image)
                 fnt = New Font("HG創英角ｺﾞｼｯｸUB", 65)
                 s = "地方競馬全場 " & Format(tarDate, "M月d日(ddd)") & vbCrLf
                 s &= "【指数グラフ・偏差値 PDF】 "
                 g.DrawString(s, fnt, Brushes.DarkBlue, 10, 220)
+                g.Dispose()
+                fnt.Dispose()
                 frm02Kanri.PictureBox1.SizeMode = PictureBoxSizeMode.AutoSize
                 ' This icon depends only on tarDate, so the file rewritten for each venue is the
                 ' same image.
@@ -548,10 +553,10 @@ Module Module18
         Dim myADORecordset, myADORecordset2 As New ADODB.Recordset
         '------元img読み込み
         Dim bm As New System.Drawing.Bitmap("C:\VB\Shop\motoTxt\Bank\白紙.jpeg")
-        frm02Kanri.PictureBox1.Image = bm
+        pSetKanriImage(bm)
         Dim clone As System.Drawing.Bitmap = _
                 New System.Drawing.Bitmap(bm)
-        frm02Kanri.PictureBox1.Image = clone
+        pSetKanriImage(clone)
         Dim g As Graphics = Graphics.FromImage(frm02Kanri.PictureBox1.Image)
         'フォントを作成
         Dim fnt As New Font("HG創英角ｺﾞｼｯｸUB", 17)
@@ -561,10 +566,12 @@ Module Module18
         '文字列を表示する
         g.DrawString(s, fnt, Brushes.DarkBlue, 5, 1)
         s = "偏差値ランク　S：連対確率70％以上　A：50％以上　B:30％以上　C:10％以上　D:10％以下"
+        fnt.Dispose()
         fnt = New Font("HG創英角ｺﾞｼｯｸUB", 11)
         '文字列を表示する
         g.DrawString(s, fnt, Brushes.DarkBlue, 600, 5)
-        ADO_dbOpen(1, "C:\VB\NarTipsterGOLD\DB\Rana.mdb", "")
+        ADO_dbOpen(1, Mid(F_myPath(), 1, 1) & ":\VB\NarTipsterGOLD\DB\Rana.mdb", "")
+        fnt.Dispose()
         fnt = New Font("HG創英角ｺﾞｼｯｸUB", 13.5)
         ' The loop counter is the tarRno parameter itself. The end bound is read once before the
         ' first pass, so the value passed in is still the last race drawn. After the loop tarRno
@@ -703,6 +710,8 @@ Module Module18
         End If
 
         dbCon01.Close()
+        g.Dispose()
+        fnt.Dispose()
         frm02Kanri.PictureBox1.SizeMode = PictureBoxSizeMode.AutoSize
         ' startNo decides the file name. A full-day icon gets "偏差値予想.jpeg" and a partial one gets
         ' "-Last.jpeg".
@@ -712,6 +721,14 @@ Module Module18
         Else
             frm02Kanri.PictureBox1.Image.Save("C:\VB\Shop\TwitterZenba\" & F_nagoyaName(tarZyo) & "偏差値予想-Last.jpeg", ImageFormat.Jpeg)
             frm02Kanri.PictureBox1.Image.Save("C:\VB\Shop\pdfNar\" & F_nagoyaName(tarZyo) & "偏差値予想-Last.jpeg", ImageFormat.Jpeg)
+        End If
+    End Sub
+
+    Private Sub pSetKanriImage(ByVal img As System.Drawing.Image)
+        Dim oldImg As System.Drawing.Image = frm02Kanri.PictureBox1.Image
+        frm02Kanri.PictureBox1.Image = img
+        If oldImg IsNot Nothing AndAlso oldImg IsNot img Then
+            oldImg.Dispose()
         End If
     End Sub
 
@@ -1097,7 +1114,7 @@ Module Module18
 
             myADORecordset2.Fields("spMax" & cnt02).Value = spMax02(Zyuni(cnt02, 0), 0)
             myADORecordset2.Fields("zenCyaku" & cnt02).Value = U_cyaku(Zyuni(cnt02, 0), 1)
-            myADORecordset2.Fields("R_ana" & cnt02 & "Kyakusitu").Value = U_kyakusitu(cnt02, 0)
+            myADORecordset2.Fields("R_ana" & cnt02 & "Kyakusitu").Value = U_kyakusitu(Zyuni(cnt02, 0), 0)
         Next
         myADORecordset2.Fields("R_date").Value = R_date
         myADORecordset2.Fields("R_zyo").Value = R_zyo
@@ -1440,9 +1457,10 @@ Module Module18
         txtFile &= "<P><A href='http://www.tipster-site.example'>http://www.tipster-site.example</A></P></BODY></HTML>"
         txtFile02 &= "<P><A href='http://www.tipster-site.example/yosou.html'>Web閲覧http://www.tipster-site.example/yosou.html</A></P></BODY></HTML>"
         txtFile03 &= "<P><A href='http://www.rating-board.example/'>統一レーティングhttp://www.rating-board.example/</A></P></BODY></HTML>"
-        ' Drops the trailing "・". There must be at least one index entry. With none, ZyoMei is
-        ' empty, Left receives -1 and raises.
-        ZyoMei = Left(ZyoMei, Len(ZyoMei) - 1)
+        ' Drops the trailing "・". With no index entry, ZyoMei is empty and is left as it is.
+        If Len(ZyoMei) > 0 Then
+            ZyoMei = Left(ZyoMei, Len(ZyoMei) - 1)
+        End If
         ' Inserts a line break before the headings that begin with these markers.
         strSuisyoA = Replace(strSuisyo, "■鉄", "<BR>■鉄")
         strSuisyoA = Replace(strSuisyoA, "■推", "<BR>■推")
