@@ -88,6 +88,7 @@ Module Module19
         strTitle = frm00Main.Label1.Text
         ' Graphs are shifted down by Row (10) so they start below this title.
         e.Graphics.DrawString(strTitle, printFont, Brushes.Black, e.MarginBounds.Left, e.MarginBounds.Top)
+        printFont.Dispose()
 
         For i = 1 To R_tousuu
 
