@@ -117,6 +117,8 @@ L0:
                 .Item(0, rc - 1).Value = U_waku(rc, 0)
                 .Item(0, rc - 1).Style.Alignment = DataGridViewContentAlignment.MiddleCenter
 
+                .Item(0, rc - 1).Style.BackColor = System.Drawing.Color.Empty
+                .Item(0, rc - 1).Style.ForeColor = System.Drawing.Color.Empty
                 Select Case U_waku(rc, 0)
                     Case 1
                         '白
