@@ -110,6 +110,7 @@ Module Module22
         ' FileMode.Create overwrites an existing file but does not create the yyMMdd folder, which
         ' must already exist.
         Dim fs As FileStream = New FileStream(fileName, FileMode.Create, FileAccess.Write)
+        Try
         Dim writer As PdfWriter = PdfWriter.GetInstance(document, fs)
 
         document.AddTitle(Format(tarDate, "yy/MM/dd") + tarZyo)
@@ -264,8 +265,10 @@ Module Module22
             document.Add(image)
         Next rno
 
-        ' Close finishes the PDF. Without it the file is incomplete.
-        document.Close()
+        Finally
+            ' Close finishes the PDF. Without it the file is incomplete.
+            document.Close()
+        End Try
     End Sub
     '------------------------------------------------------
     ' ジャペンを作成
@@ -328,6 +331,7 @@ Module Module22
         document = New Document(PageSize.A4.Rotate)
 
         Dim fs As FileStream = New FileStream(tarFileName, FileMode.Create, FileAccess.Write)
+        Try
         Dim writer As PdfWriter = PdfWriter.GetInstance(document, fs)
 
         document.Open()
@@ -341,6 +345,14 @@ Module Module22
         document.Add(image)
 
         document.Close()
+        Catch
+            Try
+                document.Close()
+            Catch
+            End Try
+            fs.Close()
+            Throw
+        End Try
     End Sub
     '------------------------------------------------------
     ' グラフPDFデータの作成
@@ -351,6 +363,7 @@ Module Module22
         document = New Document(PageSize.A4.Rotate)
 
         Dim fs As FileStream = New FileStream(tarFileName, FileMode.Create, FileAccess.Write)
+        Try
         Dim writer As PdfWriter = PdfWriter.GetInstance(document, fs)
 
         document.Open()
@@ -363,6 +376,14 @@ Module Module22
         document.Add(image)
 
         document.Close()
+        Catch
+            Try
+                document.Close()
+            Catch
+            End Try
+            fs.Close()
+            Throw
+        End Try
     End Sub
 End Module
 End Namespace
