@@ -55,6 +55,7 @@ Module Module23
         frm00Main.PictureGraphAll.Height = frm00Main.PictureGraphAll.Width * 0.7
         Dim bmp As New Bitmap(frm00Main.PictureGraphAll.Width, frm00Main.PictureGraphAll.Height)
         Dim g As Graphics = Graphics.FromImage(bmp)
+        Try
         g.Clear(Color.White)
 
         ' A 30-pixel strip at the top holds the race info text, and the grid starts below it.
@@ -69,6 +70,7 @@ Module Module23
             '14font
             Dim f As New Font("MS UI Gothic", 14)
             g.DrawString(strInfo(i), f, Brushes.Black, 0, 0)
+            f.Dispose()
 
             For j As Integer = 1 To intRtousuu(i)
                 Select Case j
@@ -87,7 +89,9 @@ Module Module23
                 End Select
                 ' The source name is the code, a two-digit race number and a two-digit runner
                 ' number, e.g. race 5, runner 7 gives "...0507.bmp". A missing file throws.
-                g.DrawImage(Bitmap.FromFile(strJarFolder & strKaiZyo(i) & Format(intRno(i), "00") & Format(j, "00") & ".bmp"), defX, defY, sx, sy)
+                Using src As Image = Bitmap.FromFile(strJarFolder & strKaiZyo(i) & Format(intRno(i), "00") & Format(j, "00") & ".bmp")
+                    g.DrawImage(src, defX, defY, sx, sy)
+                End Using
             Next
         Else
             ' Larger fields use 5 columns of 600 x 414 pixels.
@@ -96,6 +100,7 @@ Module Module23
             '14font
             Dim f As New Font("MS UI Gothic", 14)
             g.DrawString(strInfo(i), f, Brushes.Black, 0, 0)
+            f.Dispose()
 
             For j As Integer = 1 To intRtousuu(i)
                 Select Case j
@@ -112,9 +117,17 @@ Module Module23
                         defX = sx * (j - 16)
                         defY = sy * 3 + hInfo
                 End Select
-                g.DrawImage(Bitmap.FromFile(strJarFolder & strKaiZyo(i) & Format(intRno(i), "00") & Format(j, "00") & ".bmp"), defX, defY, sx, sy)
+                Using src As Image = Bitmap.FromFile(strJarFolder & strKaiZyo(i) & Format(intRno(i), "00") & Format(j, "00") & ".bmp")
+                    g.DrawImage(src, defX, defY, sx, sy)
+                End Using
             Next
         End If
+        Catch
+            bmp.Dispose()
+            Throw
+        Finally
+            g.Dispose()
+        End Try
 
         frm00Main.PictureGraphAll.Image = bmp
         frm00Main.PictureGraphAll.Visible = False
@@ -134,6 +147,10 @@ Module Module23
         bmp.Dispose()
     End Sub
     Private Sub readKaisai()
+        Array.Clear(strKaiZyo, 0, strKaiZyo.Length)
+        Array.Clear(intRno, 0, intRno.Length)
+        Array.Clear(intRtousuu, 0, intRtousuu.Length)
+        Array.Clear(strInfo, 0, strInfo.Length)
         Dim sr As New StreamReader(strJarFolder & "00.csv", System.Text.Encoding.GetEncoding("shift_jis"))
 
         Dim strKaisai As String = sr.ReadLine()
