@@ -33,6 +33,7 @@ Module Module24
         ' that name.
         Dim strPdfName As String = strPdfFolder & "JRA" & Format(targetDate, "yyyyMMdd") & ".pdf"
         Dim FS As New FileStream(strPdfName, FileMode.Create, FileAccess.Write)
+        Try
         Dim writer As PdfWriter = PdfWriter.GetInstance(pdfDoc, FS)
         'PDFオブジェクトヘッダー情報の設定
         pdfDoc.AddTitle(Format(targetDate, "yy/MM/dd") & "JRA")
@@ -106,10 +107,17 @@ Module Module24
             End If
         Next
 
-        'PDFドキュメントを閉じる（※必ず閉じること）
-        pdfDoc.Close()
+        Finally
+            'PDFドキュメントを閉じる（※必ず閉じること）
+            Try
+                If pdfDoc.IsOpen() Then pdfDoc.Close()
+            Finally
+                FS.Close()
+            End Try
+        End Try
     End Sub
     Private Sub readKaisai()
+        Array.Clear(strKaiZyo, 0, strKaiZyo.Length)
         Dim sr As New StreamReader(strJarFolder & "00.csv", System.Text.Encoding.GetEncoding("shift_jis"))
 
         Dim strKaisai As String = sr.ReadLine()
