@@ -51,6 +51,9 @@ Module Module25
             frm00Main.gridTaisenUma.Item(0, x0 - 1).Value = U_waku(x0, 0)
             frm00Main.gridTaisenUma.Item(0, x0 - 1).Style.Alignment = DataGridViewContentAlignment.MiddleCenter
 
+            frm00Main.gridTaisenUma.Item(0, x0 - 1).Style.BackColor = Color.Empty
+            frm00Main.gridTaisenUma.Item(0, x0 - 1).Style.ForeColor = Color.Empty
+
             Select Case U_waku(x0, 0)
                 ' Gate 1 gets no colours and keeps the grid default style.
                 Case Is = 1
@@ -186,6 +189,8 @@ Module Module25
             frm00Main.gridTaisenUma.Item(0, x0 - 1).Value = U_waku(x0, 0)
             frm00Main.gridTaisenUma.Item(0, x0 - 1).Style.Alignment = DataGridViewContentAlignment.MiddleCenter
 
+            frm00Main.gridTaisenUma.Item(0, x0 - 1).Style.BackColor = Color.Empty
+            frm00Main.gridTaisenUma.Item(0, x0 - 1).Style.ForeColor = Color.Empty
             Select Case U_waku(x0, 0)
                 Case Is = 1
 
