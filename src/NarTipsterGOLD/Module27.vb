@@ -144,7 +144,7 @@ Module Module27
         s = s + " AND DataKubun <> '0'"
         rs.Open(s, dbCon01, ADODB.CursorTypeEnum.adOpenKeyset, _
         ADODB.LockTypeEnum.adLockOptimistic)
-        If rs.RecordCount > 1 Then
+        If rs.RecordCount > 0 Then
             Dim intKyoCnt As Integer
 
             With frm01Kaisai.DataGridView1
@@ -275,8 +275,9 @@ Module Module27
 
         Dim nCnt As Integer
         Dim atodori As Integer
-        ' A day with no venues returns here, and the grid is left as it was.
+        ' A day with no venues returns here, and the grid is emptied.
         If IsNothing(Kaisai(0, 0)) Then
+            frm01Kaisai.gridHonzitu.Rows.Clear()
             Exit Sub
         End If
 
@@ -356,6 +357,7 @@ errPorc:
         Dim atodori As Integer
         ' Slot 10 is the first slot of the second day.
         If IsNothing(Kaisai(0, 10)) Then
+            frm01Kaisai.gridYokuzitu.Rows.Clear()
             Exit Sub
         End If
 
