@@ -22,7 +22,7 @@ Module Module29
 ' Any failure, whether opening the database or the T_U table, lands here and reports NoExist.
 ExitSUB:
         MsgBox("NoExist")
-        dbCon01.Close()
+        If dbCon01 IsNot Nothing AndAlso dbCon01.State = ADODB.ObjectStateEnum.adStateOpen Then dbCon01.Close()
     End Sub
     Public Sub ADODB_test_bak2()
         Dim rs1 As New ADODB.Recordset
@@ -101,7 +101,7 @@ ExitSUB:
                 rs2.AddNew()
                 rs2.Fields("R_code").Value = R_code
                 rs2.Fields("R_date").Value = R_date
-                rs2.Fields("R_zyo").Value = R_zyo
+                rs2.Fields("R_zyo").Value = Mid(R_code, 1, 2)
                 rs2.Fields("U_no").Value = rs1.Fields("U_no").Value
                 rs2.Fields("U_waku").Value = rs1.Fields("U_waku").Value
                 rs2.Fields("U_name").Value = rs1.Fields("U_name").Value
