@@ -88,6 +88,9 @@ Module Module3
 
         Next
 
+        myGraphic.Dispose()
+        font1.Dispose()
+
         ' The bitmap is saved as JPEG and then disposed here. PictureGraphAll has no image when
         ' this returns.
         frm00Main.PictureGraphAll.Image = MYBMP
@@ -173,6 +176,9 @@ Module Module3
             myGraphic.DrawImage(frm00Main.Picture1.Image, hx, hy, r, gh)
 
         Next
+
+        myGraphic.Dispose()
+        font1.Dispose()
 
         ' Unlike drawAllGraph02, this keeps the bitmap in PictureGraphAll. outJpegGraph saves and
         ' disposes it.
