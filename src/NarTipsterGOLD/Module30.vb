@@ -254,7 +254,7 @@ Module Module30
 
                 Call dbRs02.Open(strSQL, dbCon03, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
 
-                If dbRs02.Fields("A_time").Value Is System.DBNull.Value Then
+                If dbRs02.EOF OrElse dbRs02.Fields("A_time").Value Is System.DBNull.Value Then
                     dbRs.Fields("R_sisuu").Value = 0
                     dbRs.Update()
                 Else
@@ -315,7 +315,7 @@ Module Module30
 
             strSQL = "SELECT * FROM T_Rdata"
             strSQL = strSQL & " WHERE R_zyo = '" & SqlText(dbRs.Fields("S_zyo").Value) & "'"
-            strSQL = strSQL & " AND R_date = #" & dbRs.Fields("S_date").Value & "#"
+            strSQL = strSQL & " AND R_date = #" & Format(dbRs.Fields("S_date").Value, "yyyy/MM/dd") & "#"
             strSQL = strSQL & " AND R_sisuu <> 0"
             strSQL = strSQL & " AND R_siba = " & dbRs.Fields("S_siba").Value & ""
 
@@ -343,7 +343,7 @@ Module Module30
 
             strSQL = "SELECT * FROM T_Rdata"
             strSQL = strSQL & " WHERE R_zyo = '" & SqlText(dbRs.Fields("S_zyo").Value) & "'"
-            strSQL = strSQL & " AND R_date = #" & dbRs.Fields("S_date").Value & "#"
+            strSQL = strSQL & " AND R_date = #" & Format(dbRs.Fields("S_date").Value, "yyyy/MM/dd") & "#"
             strSQL = strSQL & " AND R_sisuu <> 0"
             strSQL = strSQL & " AND R_siba = " & dbRs.Fields("S_siba").Value & ""
 
