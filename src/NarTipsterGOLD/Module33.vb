@@ -48,6 +48,8 @@ Module Module33
             frm00Main.gridSenko.Item(0, 行 - 1).Value = U_waku(行, 0)
             frm00Main.gridSenko.Item(0, 行 - 1).Style.Alignment = DataGridViewContentAlignment.MiddleCenter
             ' Frame codes outside 2 to 8 leave the cell white with black text, as code 1 does.
+            frm00Main.gridSenko.Item(0, 行 - 1).Style.BackColor = Color.Empty
+            frm00Main.gridSenko.Item(0, 行 - 1).Style.ForeColor = Color.Empty
             Select Case U_waku(行, 0)
                 Case 1  '枠なし
                 Case 2  '黒
@@ -174,6 +176,8 @@ Module Module33
             '枠色
             frm00Main.gridSenko.Item(0, 行 - 1).Value = U_waku(行, 0)
             frm00Main.gridSenko.Item(0, 行 - 1).Style.Alignment = DataGridViewContentAlignment.MiddleCenter
+            frm00Main.gridSenko.Item(0, 行 - 1).Style.BackColor = Color.Empty
+            frm00Main.gridSenko.Item(0, 行 - 1).Style.ForeColor = Color.Empty
             Select Case U_waku(行, 0)
                 Case 1  '枠なし
                 Case 2  '黒
@@ -452,8 +456,15 @@ Err_DrawSenko:
 
         Next
 
+        g.Dispose()
+        font1.Dispose()
+
         '表示位置修正
+        Dim oldImage As Image = frm00Main.PicCorner.Image
         frm00Main.PicCorner.Image = bmp
+        If oldImage IsNot Nothing Then
+            oldImage.Dispose()
+        End If
         frm00Main.PicCorner.Top = frm00Main.gridSenko.Top
 
         Exit Sub
