@@ -11,6 +11,7 @@ Module Module35
         Call ADO_dbOpen(1, "C:\VB\NarTipsterGOLD\DB\JraVanDbNew.mdb", "")
         Call ADO_dbOpen(2, Mid(F_myPath(), 1, 1) & ":\VB\NarTipsterGOLD\DB\motofile.mdb", "<password>")
 
+        Try
         'KAISAI
         'MOTOFILE
         'T_Kaisai
@@ -55,6 +56,12 @@ Module Module35
 
         dbCon01.Close()
         dbCon02.Close()
+        Finally
+            If dbRs02.State <> ObjectStateEnum.adStateClosed Then dbRs02.Close()
+            If dbRs01.State <> ObjectStateEnum.adStateClosed Then dbRs01.Close()
+            If dbCon01.State <> ObjectStateEnum.adStateClosed Then dbCon01.Close()
+            If dbCon02.State <> ObjectStateEnum.adStateClosed Then dbCon02.Close()
+        End Try
         MsgBox("完了")
     End Sub
     Public Sub WriteKaisaiToMotofile()
@@ -74,12 +81,14 @@ Module Module35
 
         Dim j, jj As Integer
         For i As Integer = 0 To UBound(strZyoName)
+            jj = 0
             For j = 1 To 25
                 If Mid(strMotoTxt(j, 1), 1, 2) = strZyoName(i) Then
                     jj = j
                     Exit For
                 End If
             Next
+            If jj = 0 Then Continue For
 
             For ii As Integer = 2 To 33
                 If strMotoTxt(jj, ii) = "" Then
