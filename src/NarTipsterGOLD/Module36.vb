@@ -287,7 +287,7 @@ Module Module36
 
         ' Inserts into a top-seven table; slot 0 is not used. A figure of 0 counts as missing and
         ' is skipped, and the -100 seed lets any higher figure enter.
-        For tarNo = 1 To 16
+        For tarNo = 1 To R_tousuu
             If anaSisuuLast(tarNo) <> 0 Then
                 ' Comparisons are strict, so on a tie the runner with the lower number keeps the
                 ' higher slot.
@@ -525,7 +525,7 @@ Module Module36
                     Case Math.Round(R_kyori / 100) - 2
                         kankeiKyori = 0.05
                     Case Math.Round(R_kyori / 100) + 2
-                        kankeiKyori = 1
+                        kankeiKyori = 0.05
                     Case Math.Round(R_kyori / 100) - 3
                         kankeiKyori = 0.1
                     Case Math.Round(R_kyori / 100) + 3
@@ -830,7 +830,7 @@ Module Module36
                     Case Math.Round(R_kyori / 100) - 2
                         kankeiKyori = 0.05
                     Case Math.Round(R_kyori / 100) + 2
-                        kankeiKyori = 1
+                        kankeiKyori = 0.05
                     Case Math.Round(R_kyori / 100) - 3
                         kankeiKyori = 0.1
                     Case Math.Round(R_kyori / 100) + 3
