@@ -279,7 +279,7 @@ Module Module40
                 ' Cells with no matching race are blanked rather than showing 0 or the -100 floor.
                 If umaBunseki(y1, x1, 2) <> 0 Then
                     If [type] = 3 Then
-                        frm00Main.gridUmaBunseki(x1 * 2, y1).Value = Math.Ceiling(umaBunseki(y1, x1, [type]) * 100) & "%"
+                        frm00Main.gridUmaBunseki(x1 * 2, y1).Value = Math.Ceiling(Math.Round(umaBunseki(y1, x1, [type]) * 100, 4)) & "%"
                         frm00Main.gridUmaBunseki(x1 * 2 + 1, y1).Value = umaBunseki(y1, x1, 2)
                     Else
                         frm00Main.gridUmaBunseki(x1 * 2, y1).Value = umaBunseki(y1, x1, [type])
@@ -332,8 +332,8 @@ Module Module40
             On Error GoTo L0
         End If
         ' The "all" value still excludes weights of 1000 or more.
-        If tarWord = "全体重" And U_taizyu(tarNo, RirekiNo) < 1000 Then
-            selTaizyu = True
+        If tarWord = "全体重" Then
+            selTaizyu = U_taizyu(tarNo, RirekiNo) < 1000
             Exit Function
         End If
 
@@ -344,6 +344,12 @@ Module Module40
 
         Dim tarNum As Integer
         tarNum = Mid(tarWord, InStr(tarWord, "kg") - 3, 3)
+
+        ' The open-ended top label of N kg covers weights above N.
+        If tarWord.EndsWith("kg～") Then
+            selTaizyu = U_taizyu(tarNo, RirekiNo) > tarNum And U_taizyu(tarNo, RirekiNo) < 1000
+            Exit Function
+        End If
 
         ' A label of N kg covers weights above N-5 up to N. For ～440kg that is above 435 up to
         ' 440.
