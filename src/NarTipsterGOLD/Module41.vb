@@ -121,7 +121,7 @@ Module Module41
             Call subTekiseiChart(UnoTozyoNo)
             Select Case sirusi(UnoTozyoNo)
                 Case "◎"
-                    frm00Main.Chart1.SaveImage("C:\VB\Shop\TwitterZenba\20-00chart" & UnoTozyoNo, System.Drawing.Imaging.ImageFormat.Jpeg)
+                    Call outForm01MainToJpeg("C:\VB\Shop\TwitterZenba\20-00chart" & UnoTozyoNo)
                 Case "○"
                     Call outForm01MainToJpeg("C:\VB\Shop\TwitterZenba\20-15chart" & UnoTozyoNo)
                 Case "▲"
@@ -331,7 +331,7 @@ Module Module41
         ' that mark.
         u = New System.IO.StreamWriter("C:\VB\Shop\TwitterZenba\ZenbaOut.txt", False, System.Text.Encoding.GetEncoding("UTF-8"))
         u.WriteLine("" & txtZen) : u.WriteLine("") : u.Close()
-        frm00Main.butKanri.Visible = True : booInsta = False
+        frm00Main.butKanri.Visible = True : frm00Main.gridKensyou.Visible = True : booInsta = False
         frm00Main.TabMain.SelectedIndex = 1 : Exit Sub
     End Sub
     ''' <summary>
@@ -638,6 +638,7 @@ Module Module41
         Dim UnoTozyoNo As Integer
         ' Only ◎ ○ ▲ △ are collected here. Slot 5 keeps its earlier value until modTwitterZemba
         ' fills it.
+        Array.Clear(UnoRank, 1, 4)
         For UnoTozyoNo = 1 To R_tousuu
             Select Case sirusi(UnoTozyoNo)
                 Case "◎" : UnoRank(1) = UnoTozyoNo
@@ -888,9 +889,9 @@ Module Module41
         End If
 
         System.IO.Directory.CreateDirectory("C:\VB\NarTipsterGOLD\PDF\" & Format(R_date, "yyMMdd"))
-        strDir = Dir("C:\VB\NarTipsterGOLD\PDF\" & Format(R_date, "yyMMdd") & "*.*", FileAttribute.Normal)
+        strDir = Dir("C:\VB\NarTipsterGOLD\PDF\" & Format(R_date, "yyMMdd") & "\*.*", FileAttribute.Normal)
         If Len(strDir) > 1 Then
-            Kill("C:\VB\NarTipsterGOLD\PDF\" & Format(R_date, "yyMMdd") & "*.*")
+            Kill("C:\VB\NarTipsterGOLD\PDF\" & Format(R_date, "yyMMdd") & "\*.*")
         End If
 
         '20170220 番組表は無料の場合も作る
