@@ -33,6 +33,7 @@ Module Module46
         ' Races are processed by date, then track, then race number.
         strSQL = strSQL & " ORDER BY R_date ASC,R_zyo,R_no ASC"
 
+        Try
         Call dbRs.Open(strSQL, dbCon01, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
 
         Do Until dbRs.EOF
@@ -102,10 +103,20 @@ NextProcess:
             dbRs.MoveNext()
         Loop
 
-        Call dbRs.Close()
+        Finally
+        If dbRs02.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If Not dbRs02.EOF AndAlso Not dbRs02.BOF AndAlso dbRs02.EditMode <> ADODB.EditModeEnum.adEditNone Then
+                dbRs02.CancelUpdate()
+            End If
+            dbRs02.Close()
+        End If
+        If dbRs.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            Call dbRs.Close()
+        End If
 
         Call dbCon02.Close()
         Call dbCon01.Close()
+        End Try
 
         frm00Main.StatusLabel1.Text = "読込完了！"
         frm00Main.Refresh()
@@ -141,7 +152,7 @@ NextProcess:
                 Exit For
             End If
         Next
-        If retry >= 5 Then
+        If retry > 5 Then
             Exit Sub
         End If
 
@@ -166,7 +177,7 @@ NextProcess:
                 Exit For
             End If
         Next
-        If retry >= 5 Then
+        If retry > 5 Then
             Exit Sub
         End If
 
