@@ -186,10 +186,11 @@ Module Module47
         TweetTxt = Replace(TweetTxt, "大月特別", frm02Kanri.txtInstHyoudai.Text, 1, -1)
 
         '馬番置換
-        TweetTxt = Replace(TweetTxt, "12番", ZyuniNew(1, 0) & "番", 1, -1)
-        ' Order matters. The 12番 replacement runs first, so if the first pick is horse 11, its
-        ' text is also matched by this replacement.
+        TweetTxt = Replace(TweetTxt, "12番", vbNullChar, 1, -1)
+        ' Order matters. The 12番 sample is held in a marker until 11番 is replaced, so the first
+        ' pick's text is never matched by this replacement.
         TweetTxt = Replace(TweetTxt, "11番", ZyuniNew(2, 0) & "番", 1, -1)
+        TweetTxt = Replace(TweetTxt, vbNullChar, ZyuniNew(1, 0) & "番", 1, -1)
 
         'noteのリンクURL置換
 
@@ -579,8 +580,8 @@ Module Module47
 
         '番号を設定する
         Dim tarUmaNo As Integer
-        ' Chart posts use an offset of 9, so index 10 gives horse 1.
-        tarUmaNo = Frm08Twitter.ComboBox1.SelectedIndex - 9
+        ' Chart posts start at index R_tousuu + 6, which gives horse 1.
+        tarUmaNo = Frm08Twitter.ComboBox1.SelectedIndex - (R_tousuu + 5)
         If GraphSyu = "" Then
             '上位表示
             TweetTxt = Replace(TweetTxt, "tarUmaNo", "■" & minaUma(tarUmaNo) & "番" & Mid(U_name(minaUma(tarUmaNo)), 1, 7) & " 予想印" & sirusi(minaUma(tarUmaNo)) & " 予想指数" & Format(anaSisuuLast(minaUma(tarUmaNo)), "###"), 1, -1)
