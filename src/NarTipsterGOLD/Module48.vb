@@ -177,8 +177,8 @@ Module Module48
     '
     Private Sub calHseichiNasi()
 
-        ' The loop covers horse numbers 1 to 16 only.
-        For nen As Integer = 1 To 16
+        ' The loop covers horse numbers 1 to 18.
+        For nen As Integer = 1 To 18
             If U_name(nen) <> "" And senkoSisuu(nen) <> 0 Then
                 Select Case U_kyakusitu(nen, 0)
                     Case "逃"
