@@ -25,7 +25,7 @@ Module Module49
         Dim sngWork As Single
 
         '変数の初期化
-        For intUma = 0 To 16
+        For intUma = 0 To 18
         For intKaiIro = 0 To 3
         For intSaAkuka = 0 To 3
             sumSisuuSa(intUma, intKaiIro) = 0
