@@ -48,7 +48,7 @@ Module Module5
         Next
 
         For i = 1 To 5
-            If Mid(strWeb, Len(strWeb) - 1, 2) = vbCrLf Then
+            If Len(strWeb) >= 2 AndAlso Mid(strWeb, Len(strWeb) - 1, 2) = vbCrLf Then
                 strWeb = Mid(strWeb, 1, Len(strWeb) - 2)
             End If
         Next
@@ -110,8 +110,10 @@ Module Module5
                 F_MaruNum = Chr(Asc("①") + n - 1)
             ' Continues the circled numbers from ㉑ by offset, e.g. 23 gives ㉓. 0 gives ⓪ and
             ' anything above 50 or below 0 is shown in parentheses, e.g. "(51)".
-            Case 21 To 50
+            Case 21 To 35
                 F_MaruNum = ChrW(AscW("㉑") + n - 21)
+            Case 36 To 50
+                F_MaruNum = ChrW(AscW("㊱") + n - 36)
             Case 0
                 F_MaruNum = "⓪"
             Case Else
@@ -173,7 +175,7 @@ Module Module5
 
 ErrHandler:
         F_ADODB_ExistTable = False
-        dbCon01.Close()
+        If dbCon01.State <> ADODB.ObjectStateEnum.adStateClosed Then dbCon01.Close()
         Exit Function
 
     End Function
@@ -414,7 +416,7 @@ ErrHandler:
         Exit Function
 
 ErrHandler01:
-        ADO_dbOpen = True
+        ADO_dbOpen = False
         MsgBox("dataファイルが開けません")
         Exit Function
     End Function
