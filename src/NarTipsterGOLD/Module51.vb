@@ -35,6 +35,7 @@ Module Module51
         Next
 
         ADO_dbOpen(1, strNarBaseFileName, "YOUR_DB_PASSWORD")
+        Try
         '--騎手--------------
         For i = 1 To R_tousuu
             '前走からの指数
@@ -48,7 +49,7 @@ Module Module51
                     rsWk_k1.Open(strSQL, dbCon01, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic, -1) 'レコードセットを開く
                     ' Only the current row is read, so if several rows share the name, only the
                     ' first one's point is used.
-                    If Not IsDBNull(rsWk_k1.Fields("point").Value) Then
+                    If Not rsWk_k1.EOF AndAlso Not IsDBNull(rsWk_k1.Fields("point").Value) Then
                         If rsWk_k1.Fields("point").Value <> 0 Then
                             kobetuKisyuSisuuKin(i, j) = rsWk_k1.Fields("point").Value
                         End If
@@ -102,7 +103,7 @@ Module Module51
             '今回の騎手指数 -----
             strSQL = "SELECT * FROM T_kisyu WHERE name = '" & Replace(U_kisyu(i, 0), "'", "''") & "'"
             rsWk_k1.Open(strSQL, dbCon01, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic, -1) 'レコードセットを開く
-            If Not IsDBNull(rsWk_k1.Fields("point").Value) Then
+            If Not rsWk_k1.EOF AndAlso Not IsDBNull(rsWk_k1.Fields("point").Value) Then
                 If rsWk_k1.Fields("point").Value <> 0 Then
                     konkaiKisyuSisuu(i) = rsWk_k1.Fields("point").Value
                 End If
@@ -153,7 +154,10 @@ Module Module51
             tekiseiKisyu(i) = (tekiseiKisyuKin(i, 5) + tekiseiKisyuKin(i, 3) + tekiseiKisyuKin(i, 1)) / 3
         Next
         '-------------------------------------
-        dbCon01.Close()
+        Finally
+            If rsWk_k1.State <> ADODB.ObjectStateEnum.adStateClosed Then rsWk_k1.Close()
+            dbCon01.Close()
+        End Try
         If booKanri = True Then
         End If
         Call WriteTekiseiMotoGrid()
