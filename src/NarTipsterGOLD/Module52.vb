@@ -87,6 +87,8 @@ Module Module52
             ' A runner with no qualifying runs gets 1 for both factors, so its final value is 1.
             If countZenZyo(R) > 0 Then
 
+                tmpReturnGat = 0
+
                 sumSisuuZenZyo(R) = sumSisuuZenZyo(R) / countZenZyo(R)
 
                 '全場
