@@ -83,6 +83,7 @@ Module Module53
                     ' From here sumSisuuZenBaba holds the mean rather than the sum. The same holds
                     ' for the other sums after their divisions.
                     sumSisuuZenBaba(i) = sumSisuuZenBaba(i) / countZenBaba(i)
+                    heikin = 0
                     If sumSisuuZenBaba(i) < 0 Then
                         ' When the all-conditions mean is below zero, heikin shifts it to +5 so
                         ' the ratio's denominator is positive. For example, a mean of -10 gives
@@ -92,8 +93,8 @@ Module Module53
                             heikin = sumSisuuHonBaba(i) * -1 + 5
                         End If
                     End If
-                    ' heikin is never reset between runners or passes, so when no negative branch
-                    ' runs it keeps its last value. It is 0 only before the first assignment.
+                    ' heikin is reset to 0 for each runner and pass, so when no negative branch
+                    ' runs it stays 0.
                     If countHonBaba(i) > 0 Then
                         sumSisuuHonBaba(i) = sumSisuuHonBaba(i) / countHonBaba(i)
                         tekiseiHonBaba(i) = (sumSisuuHonBaba(i) + heikin) / (sumSisuuZenBaba(i) + heikin)
@@ -210,6 +211,7 @@ Module Module53
 
             If countZenBaba(i) > 0 Then
                 sumSisuuZenBaba(i) = sumSisuuZenBaba(i) / countZenBaba(i)
+                heikin = 0
                 If sumSisuuZenBaba(i) < 0 Then
                     heikin = sumSisuuZenBaba(i) * -1 + 5
                     If sumSisuuZenBaba(i) > sumSisuuHonBaba(i) Then
