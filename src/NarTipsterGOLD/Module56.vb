@@ -479,7 +479,7 @@ Module Module56
                 ss2 = ""
         End Select
 
-        frm00Main.DataGridView2(1, i).Value = "脚質：" & ss2
+        frm00Main.DataGridView2(1, i).Value = "間隔：" & ss2
         frm00Main.DataGridView2(1, i).Style.BackColor = Color.LightSkyBlue
         frm00Main.DataGridView2(1, i).Style.ForeColor = Color.Black
         frm00Main.DataGridView2(1, i).Style.Font = New System.Drawing.Font("MSゴシック", 12, System.Drawing.FontStyle.Regular)
