@@ -70,7 +70,7 @@ Module Module57
             End If
         Next
 
-        Call WriteTekiseiMotoGrid()
+        Call WriteTekiseiMotoGrid(True)
 
     End Sub
 
@@ -140,7 +140,7 @@ Module Module57
     ''' Appends two columns starting at tekiseiGridColum: the source score, then the ratio. Row 0 is
     ''' a blank aqua header, and rows 1 to R_tousuu hold the entrants.
     ''' </summary>
-    Private Sub WriteTekiseiMotoGrid()
+    Private Sub WriteTekiseiMotoGrid(Optional ByVal useNouryoku As Boolean = False)
         frm00Main.gridTekiseiMoto(tekiseiGridColum, 0).Value = ""
         frm00Main.gridTekiseiMoto(tekiseiGridColum, 0).Style.ForeColor = Color.Black
         frm00Main.gridTekiseiMoto(tekiseiGridColum, 0).Style.BackColor = Color.Aqua
@@ -155,9 +155,13 @@ Module Module57
             Else
                 workZyoNo = ""
             End If
-            ' This column always shows corSisuu(i, 0), even when the call comes from
-            ' subTekiseiNouryokuNew.
-            frm00Main.gridTekiseiMoto(tekiseiGridColum, i).Value = Format(corSisuu(i, 0), "#0")
+            ' This column shows allNouryoku(i) when the call comes from
+            ' subTekiseiNouryokuNew, otherwise corSisuu(i, 0).
+            If useNouryoku Then
+                frm00Main.gridTekiseiMoto(tekiseiGridColum, i).Value = Format(allNouryoku(i), "#0")
+            Else
+                frm00Main.gridTekiseiMoto(tekiseiGridColum, i).Value = Format(corSisuu(i, 0), "#0")
+            End If
             frm00Main.gridTekiseiMoto(tekiseiGridColum, i).Style.ForeColor = Color.Black
             frm00Main.gridTekiseiMoto(tekiseiGridColum, i).Style.BackColor = Color.White
             frm00Main.gridTekiseiMoto(tekiseiGridColum, i).Style.Alignment = DataGridViewContentAlignment.MiddleCenter
