@@ -101,9 +101,12 @@ Module Module58
             Dim img As Image = Image.FromFile( _
               workDir & "\temp\" & workNo & "-chart.jpg")
             g.DrawImage(img, gX, gY, gW, gH)
+            img.Dispose()
             s = sirusi(workNo) & workNo & "番" & U_name(workNo)
             g.DrawString(s, f, Brushes.Black, gX, gY)
         Next
+        f.Dispose()
+        g.Dispose()
 
 
         frm00Main.PictureGraphAll.Image = bm
