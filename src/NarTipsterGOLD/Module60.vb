@@ -100,6 +100,7 @@ Module Module60
             ' Must run before the loop, because it sets R_tousuu, U_name and umaURL for each
             ' runner.
             Call pConvertSyutuba()
+            If R_tousuu = 0 Then Exit Sub
             For i = 1 To R_tousuu
                 frm00Main.StatusLabel1.Text = "(" & i & "/" & R_tousuu & ")" & U_name(i) & "出走履歴の読込中"
                 frm00Main.Refresh()
@@ -166,6 +167,8 @@ ErrorHandler:
         On Error GoTo 0
         'エラー処理
         MsgBox("Error-ReadWebJra")              'エラーメッセージ表示
+        If dbRs01.State <> ADODB.ObjectStateEnum.adStateClosed Then dbRs01.Close()
+        If dbCon01 IsNot Nothing AndAlso dbCon01.State <> ADODB.ObjectStateEnum.adStateClosed Then dbCon01.Close()
         Exit Sub                'プロシージャを終了する
     End Sub
     ''' <summary>
@@ -509,7 +512,7 @@ ErrorHandler:
 
     ''' <summary>
     ''' Parses the race card in strHtml into the R_ variables and slot 0 of each runner. R_tousuu is
-    ''' only ever incremented here, so it must be zero before the call.
+    ''' only incremented here, or reset to zero when parsing fails, so it must be zero before the call.
     ''' </summary>
     Private Sub pConvertSyutuba()
         If booKanri = False Then On Error GoTo ErrorHandler
@@ -723,6 +726,7 @@ ErrorHandler:
         On Error GoTo 0
         'エラー処理
         MsgBox("Error-ReadWebJraUma")    'エラーメッセージ表示
+        R_tousuu = 0
         Exit Sub                         'プロシージャを終了する
     End Sub
 End Module
