@@ -4,8 +4,8 @@ Module Module61
     Dim strWeb As String
     Dim motoFileName As String
     ''' <summary>
-    ''' Only slots 1 to 5 are used, one per mark. They are never cleared, so a mark not given this
-    ''' race keeps the runner from an earlier call, or 0 on the first.
+    ''' Only slots 1 to 5 are used, one per mark. They are cleared at the start of each call, so a
+    ''' mark not given this race stays 0.
     ''' </summary>
     Dim UnoRank(10) As Integer
 
@@ -20,6 +20,7 @@ Module Module61
         motoFileName = Format(R_date, "yyMMdd") & F_convertZyoJRA(R_zyo)
 
         Dim i As Integer
+        Array.Clear(UnoRank, 0, UnoRank.Length)
         For i = 1 To R_tousuu
             ' If two runners share a mark, the higher number wins because it is assigned last.
             Select Case sirusi(i)
@@ -192,9 +193,9 @@ Module Module61
 
         System.IO.Directory.CreateDirectory("C:\VB\JraSpAnalyzerGOLD\認証\PDF\" & Format(R_date, "yyMMdd"))
 
-        s = Dir("C:\VB\JraSpAnalyzerGOLD\認証\PDF\" & Format(R_date, "yyMMdd") & "*.*", FileAttribute.Normal)
+        s = Dir("C:\VB\JraSpAnalyzerGOLD\認証\PDF\" & Format(R_date, "yyMMdd") & "\*.*", FileAttribute.Normal)
         If Len(s) > 1 Then
-            Kill("C:\VB\JraSpAnalyzerGOLD\認証\PDF\" & Format(R_date, "yyMMdd") & "*.*")
+            Kill("C:\VB\JraSpAnalyzerGOLD\認証\PDF\" & Format(R_date, "yyMMdd") & "\*.*")
         End If
 
 
@@ -261,7 +262,9 @@ Module Module61
 
         frm00Main.TabMain.SelectedIndex = 1
         booGraph = False
-        drawGraph(UnoRank(1))
+        If UnoRank(1) > 0 Then
+            drawGraph(UnoRank(1))
+        End If
         booGraph = True
         outForm01MainToJpeg("C:\VB\Shop\TwitterZenba\01-20hkakuguraph") ''JPEG書きだす
 
