@@ -529,6 +529,7 @@ Module Module62
         frm02Kanri.PictureBox1.Image = bmp01
         '画像と同じ縮尺ImageオブジェクトをPictureBox1にセット
         frm02Kanri.PictureBox1.Image = New Bitmap(frm02Kanri.PictureBox1.Image)
+        bmp01.Dispose()
         Dim g As Graphics = Graphics.FromImage(frm02Kanri.PictureBox1.Image)
 
         Dim oFont As New Font("HG創英角ｺﾞｼｯｸUB", 40)
@@ -538,6 +539,7 @@ Module Module62
         g.DrawString(strWeb, oFont, Brushes.DarkBlue, 5, 1)
 
         Call ADO_dbOpen(1, "C:\VB\NarTipsterGOLD\DB\Rana.mdb", "")
+        oFont.Dispose()
         oFont = New Font("HG創英角ｺﾞｼｯｸUB", 25)
         Dim R As ADODB.Recordset
         R = New ADODB.Recordset
@@ -581,6 +583,8 @@ Module Module62
         ' size.
         frm02Kanri.PictureBox1.SizeMode = PictureBoxSizeMode.AutoSize
         frm02Kanri.PictureBox1.Image.Save("C:\VB\Shop\TwitterZenba\04-偏差値予想.jpeg", System.Drawing.Imaging.ImageFormat.Jpeg)
+        g.Dispose()
+        oFont.Dispose()
     End Sub
 
     Private Sub pFixTweetDB()
@@ -621,9 +625,9 @@ Module Module62
         End If
 
         Directory.CreateDirectory("C:\VB\NarTipsterGOLD\PDF\" & Format(R_date, "yyMMdd"))
-        strTemp = Dir("C:\VB\NarTipsterGOLD\PDF\" & Format(R_date, "yyMMdd") & "*.*", FileAttribute.Normal)
+        strTemp = Dir("C:\VB\NarTipsterGOLD\PDF\" & Format(R_date, "yyMMdd") & "\*.*", FileAttribute.Normal)
         If Len(strTemp) > 1 Then
-            Kill("C:\VB\NarTipsterGOLD\PDF\" & Format(R_date, "yyMMdd") & "*.*")
+            Kill("C:\VB\NarTipsterGOLD\PDF\" & Format(R_date, "yyMMdd") & "\*.*")
         End If
 
         Call outJpegBacyu("C:\VB\NarTipsterGOLD\PDF\出力\bacyu" & Format(R_no, "00") & ".jpg")
