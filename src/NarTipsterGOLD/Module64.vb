@@ -225,7 +225,9 @@ Module Module64
                 start = InStr(second, strHtml, "</td")
                 strValue = Mid(strHtml, second + 1, start - second - 1)
 
-                Odds3renTan(pan, zyo, gou) = strValue
+                If IsNumeric(strValue) Then
+                    Odds3renTan(pan, zyo, gou) = strValue
+                End If
                 ' Moving past the row end makes the next "<td" search start in the following row.
                 second = InStr(second + 2, strHtml, "</tr")
             Next
@@ -316,7 +318,9 @@ Module Module64
                 start = InStr(second, strHtml, "</td")
                 strValue = Mid(strHtml, second + 1, start - second - 1)
 
-                OddsUmaTan(pan, zyo) = strValue
+                If IsNumeric(strValue) Then
+                    OddsUmaTan(pan, zyo) = strValue
+                End If
                 second = InStr(second + 2, strHtml, "</tr")
             Next
 
@@ -489,8 +493,10 @@ Module Module64
 
                 ' The pair is stored both ways so that the row of either horse holds it, because
                 ' subOddsTanSuitei scans rows only.
-                OddsUmaRen(pan, zyo) = strValue
-                OddsUmaRen(zyo, pan) = strValue
+                If IsNumeric(strValue) Then
+                    OddsUmaRen(pan, zyo) = strValue
+                    OddsUmaRen(zyo, pan) = strValue
+                End If
                 second = InStr(second + 2, strHtml, "</tr")
             Next
 
@@ -712,6 +718,8 @@ Module Module64
             frm00Main.gridOdds(0, i).Value = U_waku(i, 0)
             frm00Main.gridOdds(0, i).Style.Alignment = DataGridViewContentAlignment.MiddleCenter
             ' Post 1 keeps the grid's default colours, and so do posts outside 1 to 8.
+            frm00Main.gridOdds(0, i).Style.BackColor = Color.Empty
+            frm00Main.gridOdds(0, i).Style.ForeColor = Color.Empty
             Select Case U_waku(i, 0)
                 Case 1
                 Case 2
@@ -739,8 +747,7 @@ Module Module64
             frm00Main.gridOdds(2, i).Style.WrapMode = DataGridViewTriState.[False]
 
             frm00Main.gridOdds(3, i).Value = U_name(i)
-            frm00Main.gridOdds(3, i).Style.Font = New Font("MSゴシック", 7, FontStyle.Bold)
-            frm00Main.gridOdds(3, i).Style.Font = New Font("MSゴシック", 7, FontStyle.Underline)
+            frm00Main.gridOdds(3, i).Style.Font = New Font("MSゴシック", 7, FontStyle.Bold Or FontStyle.Underline)
             frm00Main.gridOdds(3, i).Style.ForeColor = System.Drawing.Color.Blue
             frm00Main.gridOdds(3, i).Style.WrapMode = DataGridViewTriState.[False]
 
