@@ -12,11 +12,15 @@ Module Module67
         '頭数で用紙を決定する
         If R_tousuu <= 16 Then
         Else
+            newBmp.Dispose()
             newBmp = New System.Drawing.Bitmap("C:\VB\Shop\motoTxt\Bank\白紙縦900.jpeg")
         End If
 
         ' Drawing goes onto a copy, so the sheet file's bitmap is not altered.
+        Dim oldImage As System.Drawing.Image = frm09Debug.PictureBox1.Image
         frm09Debug.PictureBox1.Image = New System.Drawing.Bitmap(newBmp)
+        newBmp.Dispose()
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         'ImageオブジェクトのGraphicsオブジェクトを作成する
         Dim g As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(frm09Debug.PictureBox1.Image)
 
@@ -77,6 +81,7 @@ Module Module67
 
             '枠＋番号＋馬名
 
+            font1.Dispose()
             font1 = New Font("游ゴシック", 9)
             drawString1 = sirusi(j) & U_waku(j, 0) & "枠" & j & "番" & U_name(j)
             drawString1 &= " " & U_kisyu(j, 0) & "(" & U_hutan(j, 0) & ")"
@@ -171,6 +176,7 @@ Module Module67
             For i = 1 To 5
                 If U_sisuu(j, i) <> 0 Then
                     Dim diam As Single = 15
+                    font1.Dispose()
                     font1 = New Font("Segoe UI", 9, FontStyle.Bold)
                     drawString1 = U_cyaku(j, i) 'DB着データを使う
                     ' Two-digit finishes start 3 pixels further left to stay centred in the
@@ -190,6 +196,7 @@ Module Module67
                 If U_zyo(j, i) <> "" Then
 
 
+                    font1.Dispose()
                     font1 = New Font("游ゴシック", 8)
                     drawString1 = Mid(U_zyo(j, i), 1, 1) '１文字目を抽出
                     'レース距離
@@ -254,9 +261,11 @@ Module Module67
                 End If
             Next i
 
+            p.Dispose()
         Next j
 
         ' フォントを作成する
+        font1.Dispose()
         font1 = New Font("游ゴシック", 8)
 
         '基準線
@@ -271,6 +280,9 @@ Module Module67
             drawString1 = Format(baseSisuu + 20 - (i - 1) * 10, "#")
             g.DrawString(drawString1, font1, Brushes.Black, 8, leftMergin + (sizeY / 6 * i) - 7)
         Next i
+
+        font1.Dispose()
+        g.Dispose()
 
     End Sub
 
