@@ -232,8 +232,8 @@ Module Module68
             strText = Replace(strText, "マイルチャンピオンシップ", frm08TwitterNew.TextBox4.Text)
 
         Else
-            strText = Replace(strText, " #マイルチャンピオンシップ", "")
             strText = Replace(strText, " #マイルチャンピオンシップ予想", "")
+            strText = Replace(strText, " #マイルチャンピオンシップ", "")
             strText = Replace(strText, "マイルチャンピオンシップ", "最終レース")
         End If
 
@@ -378,12 +378,12 @@ Module Module68
 
             ' CInt throws on an empty or non-numeric TextBox7. The skipped indexes 0, 8, 9 and 10
             ' are tested whatever strKoumoku is; under "tousi", index 8 is ○詳細グラフInstagram and 9
-            ' and 10 do not exist. The new time uses hh, the 12-hour clock, so 12:50 plus 20
-            ' minutes is stored as 01:10.
+            ' and 10 do not exist. The new time uses HH, the 24-hour clock, so 12:50 plus 20
+            ' minutes is stored as 13:10.
             Dim intInterval As Integer = CInt(frm08TwitterNew.TextBox7.Text)
 
             'T_ToukouTime 時間更新
-            frm08TwitterNew.TextBox6.Text = Format(CDate(frm08TwitterNew.TextBox6.Text).AddMinutes(intInterval), "hh:mm")
+            frm08TwitterNew.TextBox6.Text = Format(CDate(frm08TwitterNew.TextBox6.Text).AddMinutes(intInterval), "HH:mm")
 
 
             'OPEN
@@ -574,6 +574,7 @@ Module Module68
         strTemp = strTemp & "《先行力分析》" & vbCrLf
 
         g.DrawString(strTemp, fnt, Brushes.DarkBlue, 10, 20)
+        cgraph.Dispose()
 
         ''上書き保存する
         frm02Kanri.PictureBox1.Image.Save(strFileName, ImageFormat.Jpeg)
@@ -637,6 +638,7 @@ Module Module68
         strTemp = strTemp & "《シンプルグラフ》" & vbCrLf
 
         g.DrawString(strTemp, fnt, Brushes.DarkBlue, 10, 20)
+        cgraph.Dispose()
 
         ''上書き保存する
         frm02Kanri.PictureBox1.Image.Save(strFileName, ImageFormat.Jpeg)
@@ -678,10 +680,14 @@ Module Module68
         '降順 用意したhensei()から各馬をいれる
         For i As Integer = 1 To R_tousuu
             If henSakei(R_tousuu - i) > -100 Then
-                ' IndexOf returns the first match, so two horses with the same anaHensaChi both
-                ' map to the lower horse number and the other horse is not listed. Ranks for -100
+                ' IndexOf returns the first match, so a value equal to the one above is searched
+                ' from just after that horse, and each tied horse is listed once. Ranks for -100
                 ' entries stay 0.
-                intRate(i) = Array.IndexOf(anaHensaChi, henSakei(R_tousuu - i))
+                If i > 1 AndAlso henSakei(R_tousuu - i) = henSakei(R_tousuu - i + 1) Then
+                    intRate(i) = Array.IndexOf(anaHensaChi, henSakei(R_tousuu - i), intRate(i - 1) + 1)
+                Else
+                    intRate(i) = Array.IndexOf(anaHensaChi, henSakei(R_tousuu - i))
+                End If
             End If
         Next
 
@@ -867,8 +873,8 @@ Module Module68
             str全文 = Replace(str全文, " #マイルチャンピオンシップ予想", " #" & frm08TwitterNew.TextBox4.Text & "予想")
 
         Else
-            str全文 = Replace(str全文, " #マイルチャンピオンシップ", "")
             str全文 = Replace(str全文, " #マイルチャンピオンシップ予想", "")
+            str全文 = Replace(str全文, " #マイルチャンピオンシップ", "")
         End If
 
         '先頭の改行を削除
@@ -1064,13 +1070,18 @@ Module Module68
         strText = Replace(strText, "金沢競馬", F_nagoyaName(R_zyo) & "競馬")
         strText = Replace(strText, "11R", R_no & "R")
         '指数一位〜５位
-        strText = Replace(strText, "11番", ZyuniNew(1, 0) & "番")
-        ' Each line works on the text left by the previous one. A number inserted above that
-        ' spells a later placeholder, such as 12 put in for "11番", is rewritten again here.
-        strText = Replace(strText, "12番", ZyuniNew(2, 0) & "番")
-        strText = Replace(strText, "13番", ZyuniNew(3, 0) & "番")
-        strText = Replace(strText, "14番", ZyuniNew(4, 0) & "番")
-        strText = Replace(strText, "15番", ZyuniNew(5, 0) & "番")
+        ' The placeholders are first turned into marked tokens, so a number inserted below is
+        ' never taken for a later placeholder.
+        strText = Replace(strText, "11番", vbNullChar & "1番")
+        strText = Replace(strText, "12番", vbNullChar & "2番")
+        strText = Replace(strText, "13番", vbNullChar & "3番")
+        strText = Replace(strText, "14番", vbNullChar & "4番")
+        strText = Replace(strText, "15番", vbNullChar & "5番")
+        strText = Replace(strText, vbNullChar & "1番", ZyuniNew(1, 0) & "番")
+        strText = Replace(strText, vbNullChar & "2番", ZyuniNew(2, 0) & "番")
+        strText = Replace(strText, vbNullChar & "3番", ZyuniNew(3, 0) & "番")
+        strText = Replace(strText, vbNullChar & "4番", ZyuniNew(4, 0) & "番")
+        strText = Replace(strText, vbNullChar & "5番", ZyuniNew(5, 0) & "番")
 
 
         '■note　JRA投稿URL反映
@@ -1185,11 +1196,12 @@ Module Module68
         strText = Replace(strText, "11R", R_no & "R")
         strText = Replace(strText, "12番", intSirusi(1) & "番")
         strText = Replace(strText, "ナンヨーオボロヅキ", U_name(intSirusi(1)))
+        strText = Replace(strText, "2.1倍", vbNullChar & "倍")
         ' ###.0 drops a zero before the point: 0.8 prints as .8 and 12.34 as 12.3.
         strText = Replace(strText, "1.1倍", Format(OddsTan(intSirusi(1)), "###.0") & "倍")
-        ' This runs after the win-odds replacement, so a win-odds text ending in 2.1倍, such as
-        ' 12.1倍, is rewritten here as well.
-        strText = Replace(strText, "2.1倍", Format(OddsTanSuitei(intSirusi(1)), "###.0") & "倍")
+        ' The 2.1倍 placeholder is marked before the win odds go in, so a win-odds text ending
+        ' in 2.1倍, such as 12.1倍, is left as it is.
+        strText = Replace(strText, vbNullChar & "倍", Format(OddsTanSuitei(intSirusi(1)), "###.0") & "倍")
         ' The gap is rounded to a whole number, so 7.4 shows as +7.
         strText = Replace(strText, "+12", "+" & Format(sngKoumokuTemp, "##0"))
         ' The whole "Aランク" becomes the bare rank letter, such as "B".
@@ -1489,10 +1501,11 @@ Module Module68
         strText = Replace(strText, "10/13", Format(R_date, "M/d(ddd)"))
         strText = Replace(strText, "12R", R_no & "R")
         strText = Replace(strText, "大月特別", strRname)
-        strText = Replace(strText, "12番", ZyuniNew(1, 0) & "番")
-        ' This runs after the "12番" replacement, so if ZyuniNew(1, 0) is 11, the "11番" just
-        ' inserted is replaced by ZyuniNew(2, 0) as well.
+        strText = Replace(strText, "12番", vbNullChar & "2番")
+        ' The "12番" placeholder is marked first, so if ZyuniNew(1, 0) is 11, the "11番" it
+        ' inserts is not replaced by ZyuniNew(2, 0).
         strText = Replace(strText, "11番", ZyuniNew(2, 0) & "番")
+        strText = Replace(strText, vbNullChar & "2番", ZyuniNew(1, 0) & "番")
 
         strText = Replace(strText, "「」", "「" & frm08TwitterNew.TextBox2.Text & "」")
 
@@ -1830,6 +1843,7 @@ Module Module68
         ImageSizeXeZoom = cgraph.Width * ImageZoom
 
         '画像貼り付け2
+        cgraph.Dispose()
         cgraph = Image.FromFile("C:\VB\Shop\TwitterZenba\zz-graph02-" & i & ".jpeg")
 
         ' The second graph starts right after the first, at x = 20 + width1 × 1.3488976. Both fit
@@ -1862,6 +1876,7 @@ Module Module68
         '番号指数印　馬名
         strTemp = strTemp & sirusiNew(i) & " " & i & "番 " & U_name(i)
         g.DrawString(strTemp, fnt, Brushes.DarkBlue, 10, 20)
+        cgraph.Dispose()
 
         ''上書き保存する
         frm02Kanri.PictureBox1.Image.Save(strFileName, ImageFormat.Jpeg)
@@ -1890,11 +1905,12 @@ Module Module68
 
         'EX1,EX2 を比較
         For i As Integer = 1 To R_tousuu - 1
-            ' For each equal pair, the lower-numbered horse is raised by 0.01 in both arrays
-            ' alike. IndexOf can then tell two tied horses apart, and the lower number ranks
+            ' For each equal pair with a value, the lower-numbered horse is raised by 0.01 in both
+            ' arrays alike. IndexOf can then tell two tied horses apart, and the lower number ranks
             ' first: 50.0 and 50.0 for horses 2 and 7 become 50.01 and 50.0.
+            Dim sngOrg As Single = sngHensei(i)
             For kk As Integer = i + 1 To R_tousuu
-                If sngHensei(i) = sngHensei(kk) Then
+                If sngOrg <> -100 And sngOrg = sngHensei(kk) Then
                     sngHensei(i) = sngHensei(i) + 0.01
                     intHensaChi(i - 1) = intHensaChi(i - 1) + 0.01
                 End If
@@ -2149,8 +2165,9 @@ Module Module68
 
         'EX1,EX2 を比較
         For i As Integer = 1 To R_tousuu - 1
+            Dim sngOrg As Single = sngHensei(i)
             For kk As Integer = i + 1 To R_tousuu
-                If sngHensei(i) = sngHensei(kk) Then
+                If sngOrg <> -100 And sngOrg = sngHensei(kk) Then
                     sngHensei(i) = sngHensei(i) + 0.01
                     intHensaChi(i - 1) = intHensaChi(i - 1) + 0.01
                 End If
