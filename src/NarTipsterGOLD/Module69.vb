@@ -125,6 +125,7 @@ Module Module69
             If rsRace.Fields("DataKubun").Value = 1 And booKanri = False Then
                 funSyutuRead = False
                 rsRace.Close()
+                dbCon02.Close()
                 dbCon01.Close()
                 Exit Function
             End If
@@ -201,6 +202,7 @@ Module Module69
         Else
             funSyutuRead = False
             rsRace.Close()
+            dbCon02.Close()
             dbCon01.Close()
             Exit Function
         End If
@@ -218,6 +220,7 @@ Module Module69
         If rsRace.RecordCount <> R_tousuu Then
             funSyutuRead = False
             rsRace.Close()
+            dbCon02.Close()
             dbCon01.Close()
             Exit Function
         End If
@@ -263,7 +266,7 @@ Module Module69
                         Dim kDate As Date = rsRace.Fields("Year").Value & "/" & Mid(rsRace.Fields("MonthDay").Value, 1, 2) & "/" & Mid(rsRace.Fields("MonthDay").Value, 3, 2)
                         ' The comparison is strictly earlier, so today's own entry row never
                         ' becomes a past run.
-                        If R_date > kDate Then
+                        If R_date > kDate And iKaisuu < lngMaxRireki Then
                             If rsRace.Fields("DataKubun").Value = "7" Or rsRace.Fields("DataKubun").Value = "A" Or rsRace.Fields("DataKubun").Value = "B" Then
                                 iKaisuu += 1
                                 U_date(i, iKaisuu) = kDate
