@@ -522,6 +522,7 @@ Module Module7
                     U_hutan(k, 0) = tarStr02
                 Else
                     tarStr02 = Mid(tarStr02, 2, 3)
+                    U_hutan(k, 0) = tarStr02
                 End If
 
                 '体重の入っている一つ目のオッヅセル
