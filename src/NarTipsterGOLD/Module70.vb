@@ -75,7 +75,7 @@ Namespace NarTipsterGOLD
             System.IO.Directory.CreateDirectory("C:\VB\Shop\TwitterZenba")
 
             Dim strDir As String
-            strDir = tarDirectori & Format(tarDate, "yyMMdd")
+            strDir = tarDirectori & "\" & Format(tarDate, "yyMMdd")
             If System.IO.Directory.Exists(strDir) Then
                 MsgBox("認証ディレクトリが存在します。")
             Else
@@ -92,7 +92,7 @@ Namespace NarTipsterGOLD
             System.IO.Directory.CreateDirectory(tarDirectori & "\" & Format(tarDate, "yyMMdd") & "\SP")
 
             '変数に開催日当日のレースデータを格納
-            Dim a_R() As String
+            Dim a_R(0) As String
 
             Dim saxist As Long
             saxist = 0
@@ -114,7 +114,7 @@ Namespace NarTipsterGOLD
             ' cursor reports -1.
             rs01.Open(strSQL, dbCon01, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
 
-            If rs01.RecordCount > 1 Then
+            If rs01.RecordCount > 0 Then
                 ReDim a_R(rs01.RecordCount)
 
                 While rs01.EOF = False
@@ -153,6 +153,7 @@ Namespace NarTipsterGOLD
                 For r = 0 To 11
                     zyunkaiTousuu(r + 1) = 0
                 Next r
+                lastRno = 0
                 Dim tmp11 As String
                 If a_R(i) = "名古屋" Then
                     tmp11 = "名古"
@@ -772,7 +773,7 @@ Namespace NarTipsterGOLD
                 End While
             End Using
 
-            strMobile = strMobile & Replace(saxMobile04Tenkai, "PCFileName", "../J" & F_convertZyoJRA(R_zyo) & "_" & Format(R_date, "MMdd") & "-" & Format(R_no, "00") & "R.html")
+            strMobile = strMobile & Replace(saxMobile04Tenkai, "PCFileName", "../J" & F_convertZyoJRA(R_zyo) & "-" & Format(R_date, "MMdd") & "-" & Format(R_no, "00") & "R.html")
 
             ' <TARGET>直下にWeb
             outFileMb = New StreamWriter(fileSarab & "J" & F_convertZyoJRA(R_zyo) & "_" & Format(R_date, "MMdd") & "-" & Format(R_no, "00") & "R.html", False, System.Text.Encoding.GetEncoding("UTF-8"))
@@ -1076,7 +1077,7 @@ Namespace NarTipsterGOLD
                                     ByVal startNo As Integer)
 
             Dim srcDir As String
-            srcDir = "C:\VB\JraSpAnalyzerGOLD\認証\"
+            srcDir = Mid(F_myPath, 1, 1) & ":\VB\JraSpAnalyzerGOLD\認証\"
 
 
             Dim targetPath As String
