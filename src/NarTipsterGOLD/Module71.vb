@@ -20,6 +20,7 @@ Module Module71
         ' 32bpp ARGB, which Graphics.FromImage accepts even when the source JPEG's format would
         ' not.
         frm02Kanri.PictureBox1.Image = New Bitmap(b)
+        b.Dispose()
 
         Dim g As Graphics = Graphics.FromImage(frm02Kanri.PictureBox1.Image)
         Dim font_r As New Font("HG創英角ｺﾞｼｯｸUB", 70)
@@ -71,7 +72,7 @@ Module Module71
         ' A keyset cursor makes RecordCount return the real row count instead of -1.
         rs.Open(strSQL, dbCon01, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
 
-        If rs.RecordCount > 1 Then
+        If rs.RecordCount >= 1 Then
             For k = 1 To rs.RecordCount
                 Dim jName = "Ｊ" & F_convertJraCodeToName(rs.Fields("JyoCD").Value)
                 j_name = j_name & jName & "競馬" & vbCrLf
@@ -126,6 +127,7 @@ Module Module71
         Dim b As New Bitmap("C:\VB\Shop\motoTxt\Bank\白紙縦900.jpeg")
         frm02Kanri.PictureBox1.Image = b
         frm02Kanri.PictureBox1.Image = New Bitmap(b)
+        b.Dispose()
 
         Dim g As Graphics = Graphics.FromImage(frm02Kanri.PictureBox1.Image)
         Dim font_r As New Font("HG創英角ｺﾞｼｯｸUB", 17)
@@ -140,12 +142,14 @@ Module Module71
             s = "偏差値ランク　S：連対確率60％以上　A：40％以上　B:20％以上　C:10％以上　D:10％以下"
         End If
 
+        font_r.Dispose()
         font_r = New Font("HG創英角ｺﾞｼｯｸUB", 11)
         g.DrawString(s, font_r, Brushes.DarkBlue, 600.0F, 5.0F)
 
 
         ADO_dbOpen(1, "C:\VB\NarTipsterGOLD\DB\JraRanaNew.mdb", "")
 
+        font_r.Dispose()
         font_r = New Font("HG創英角ｺﾞｼｯｸUB", 13.5)
 
 
@@ -204,6 +208,9 @@ Module Module71
                         ' Because anaHensaChi is indexed by U_no, the index found is the horse
                         ' number.
                         Dim n As Integer = Array.IndexOf(Of Single)(anaHensaChi, sortHensaChi(i))
+                        If i < R_tousuu - 1 AndAlso sortHensaChi(i + 1) = sortHensaChi(i) Then
+                            n = Array.IndexOf(Of Single)(anaHensaChi, sortHensaChi(i), tmpHensaChi(R_tousuu - i - 1) + 1)
+                        End If
 
                         tmpHensaChi(R_tousuu - i) = n
 
@@ -285,7 +292,7 @@ Module Module71
                         mozi_y = 25
                     Case Else
                         mozi_x = (tarRno - 7) * 210 + 10
-                        mozi_y = 335
+                        mozi_y = 475
                 End Select
 
                 g.DrawString(s, font_r, Brushes.DarkBlue, mozi_x, mozi_y)
@@ -293,6 +300,8 @@ Module Module71
         End If
 
         dbCon01.Close()
+        font_r.Dispose()
+        g.Dispose()
 
         frm02Kanri.PictureBox1.SizeMode = PictureBoxSizeMode.AutoSize
         If startNo = 1 Then
