@@ -98,6 +98,8 @@ Module Module8
 
             Next
 
+            lngStart = InStr(InStr(1, strHtml, "<th>年月日"), strHtml, "<tbody")
+
             ' Cells are read strictly in the site's column order. Each search starts from the
             ' previous position, so adding, removing or reordering a block shifts every field
             ' after it.
@@ -176,7 +178,8 @@ Module Module8
                 lngPoint1 = InStr(lngPoint1 + 1, strTmp, "<p")
                 lngPoint1 = InStr(lngPoint1 + 1, strTmp, ">")
                 Dim lngpoint2 As Integer
-                lngpoint2 = InStr(lngPoint1, strTmp, "<")
+                lngpoint2 = InStr(lngPoint1 + 1, strTmp, "<")
+                If lngpoint2 = 0 Then lngpoint2 = Len(strTmp) + 1
                 Dim strTmp1 As String
                 strTmp1 = Mid(strTmp, lngPoint1 + 1, lngpoint2 - lngPoint1 - 1)
 
@@ -785,7 +788,7 @@ Err_Renamed:
                 ' "3/12" gives finish 3 and field size 12, reading up to 3 characters after "/".
                 ' Without "/", finish is 0 and U_tousuu is left unchanged.
                 If InStr(1, strMotoTxt(lngYear + l, 13), "/", CompareMethod.Binary) > 0 Then
-                    U_cyaku(i, intCount) = CType(Left(strMotoTxt(lngYear + l, 13), InStr(1, strMotoTxt(lngYear + l, 13), "/", CompareMethod.Binary) - 1), Long)
+                    U_cyaku(i, intCount) = CType(Val(Left(strMotoTxt(lngYear + l, 13), InStr(1, strMotoTxt(lngYear + l, 13), "/", CompareMethod.Binary) - 1)), Long)
                     U_tousuu(i, intCount) = CType(Mid(strMotoTxt(lngYear + l, 13), InStr(1, strMotoTxt(lngYear + l, 13), "/", CompareMethod.Binary) + 1, 3), Long)
                 Else
                     U_cyaku(i, intCount) = 0
