@@ -35,6 +35,11 @@ Module Module9
             frm00Main.Picture3.Height = (frm00Main.Picture3.Width * 0.7) + 10 + 260
         End If
 
+        ' The canvas also holds the footnote line below the last row.
+        Using noteFont As New Font("MS UI Gothic", 24)
+            frm00Main.Picture3.Height = Math.Max(frm00Main.Picture3.Height, CInt(Math.Ceiling(zoom * R_tousuu + midasiHaba + 20 + 1 + noteFont.Height)))
+        End Using
+
         'キャンバスのサイズを決定
         Dim aBitmap As New System.Drawing.Bitmap(frm00Main.Picture3.Width, frm00Main.Picture3.Height)
         'キャンバスのクリエート
@@ -188,6 +193,18 @@ Module Module9
                 Else
                     barei(2) = ""
                 End If
+                Select Case U_baba(u, w)
+                    Case 1
+                        barei(0) = "良"
+                    Case 2
+                        barei(0) = "稍"
+                    Case 3
+                        barei(0) = "重"
+                    Case 4
+                        barei(0) = "不"
+                    Case Else
+                        barei(0) = ""
+                End Select
                 '芝ダート
                 If U_siba(u, w) = 1 Then
                     barei(3) = "芝"
@@ -239,8 +256,14 @@ Module Module9
         y = zoom * R_tousuu + midasiHaba + 20
         Str = "※出走履歴の塗りつぶしは連対目安指数を上回っている。"
         g.DrawString(Str, aFont, Brushes.Black, 10, y + 1)
+        g.Dispose()
+        aPen.Dispose()
+        aFont.Dispose()
+        aFontB.Dispose()
 
+        Dim oldImage As Image = frm00Main.Picture3.Image
         frm00Main.Picture3.Image = aBitmap
+        If oldImage IsNot Nothing Then oldImage.Dispose()
     End Sub
 
     Public Sub drawPrintBacyu()
@@ -273,6 +296,8 @@ Module Module9
             frm00Main.gridPrintBacyu(0, r - 1).Value = U_waku(r, 0)
             frm00Main.gridPrintBacyu(0, r - 1).Style.Alignment = DataGridViewContentAlignment.MiddleCenter
             ' Gate 1 keeps the default white background.
+            frm00Main.gridPrintBacyu(0, r - 1).Style.BackColor = Color.White
+            frm00Main.gridPrintBacyu(0, r - 1).Style.ForeColor = Color.Black
             Select Case U_waku(r, 0)
                 Case 1
                 Case 2
