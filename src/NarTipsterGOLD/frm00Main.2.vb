@@ -241,14 +241,14 @@ Partial Class frm00Main
         ' Columns 4-6 hold percentages. The "%" is removed so that "45%" against "30%" compares 45
         ' - 30 = 15, and 45 sorts after 30 rather than as text.
         If e.Column.Index >= 4 And e.Column.Index <= 6 Then
-            If e.CellValue1 Is Nothing Then
-                stra = ""
+            If e.CellValue1 Is Nothing OrElse e.CellValue1.ToString = "" Then
+                stra = "-1000"
             Else
                 stra = e.CellValue1.ToString
                 stra = Replace(stra, "%", "")
             End If
-            If e.CellValue2 Is Nothing Then
-                strb = ""
+            If e.CellValue2 Is Nothing OrElse e.CellValue2.ToString = "" Then
+                strb = "-1000"
             Else
                 strb = e.CellValue2.ToString
                 strb = Replace(strb, "%", "")
@@ -263,14 +263,14 @@ Partial Class frm00Main
         Dim strb As String
 
         If e.Column.Index >= 4 And e.Column.Index <= 6 Then
-            If e.CellValue1 Is Nothing Then
-                stra = ""
+            If e.CellValue1 Is Nothing OrElse e.CellValue1.ToString = "" Then
+                stra = "-1000"
             Else
                 stra = e.CellValue1.ToString
                 stra = Replace(stra, "%", "")
             End If
-            If e.CellValue2 Is Nothing Then
-                strb = ""
+            If e.CellValue2 Is Nothing OrElse e.CellValue2.ToString = "" Then
+                strb = "-1000"
             Else
                 strb = e.CellValue2.ToString
                 strb = Replace(strb, "%", "")
@@ -287,14 +287,14 @@ Partial Class frm00Main
         ' Columns 4-15 except 8 and 13 are compared as numbers after removing "%". Columns 8 and
         ' 13 and all others keep the default comparison.
         If e.Column.Index >= 4 And e.Column.Index <= 15 And e.Column.Index <> 13 And e.Column.Index <> 8 Then
-            If e.CellValue1 Is Nothing Then
-                stra = ""
+            If e.CellValue1 Is Nothing OrElse e.CellValue1.ToString = "" Then
+                stra = "-1000"
             Else
                 stra = e.CellValue1.ToString
                 stra = Replace(stra, "%", "")
             End If
-            If e.CellValue2 Is Nothing Then
-                strb = ""
+            If e.CellValue2 Is Nothing OrElse e.CellValue2.ToString = "" Then
+                strb = "-1000"
             Else
                 strb = e.CellValue2.ToString
                 strb = Replace(strb, "%", "")
