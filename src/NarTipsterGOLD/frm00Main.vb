@@ -7,6 +7,7 @@ Partial Public Class frm00Main
         ' The count includes this process, so more than one means another copy is already running.
         If Process.GetProcessesByName(Process.GetCurrentProcess.ProcessName).Length > 1 Then
             Application.Exit()
+            Exit Sub
         End If
 
         Call appFolderCheck()
@@ -79,14 +80,13 @@ Partial Public Class frm00Main
             Dim intRace As Integer
 
             strComLine = Environment.CommandLine
-            ' The search starts at character 10 so the path is found, not the start of the quoted
-            ' string. The +5 below skips "exe", the closing quote and one space, landing on the
-            ' first argument.
-            intIns = InStr(10, strComLine, "exe")
+            ' The first argument after the program path is taken, however the path itself is
+            ' written.
+            Dim strArgs() As String = Environment.GetCommandLineArgs()
+            intIns = strArgs.Length
 
-            strKaisai = Mid(strComLine, intIns + 5, 30)
-            ' Mid returns an empty string when the start lies past the end, so with no argument
-            ' nothing is loaded.
+            strKaisai = If(intIns > 1, Mid(strArgs(1), 1, 30), "")
+            ' With no argument strKaisai is empty, so nothing is loaded.
             If strKaisai <> "" Then
                 Activate()
                 strTarZyo = Mid(strKaisai, 1, 2)
