@@ -9,9 +9,9 @@ Public Class frm01Kaisai
     Private Sub gridYokuzitu_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles gridYokuzitu.CellContentClick
         Dim wGridYokuzitu As DataGridView = gridYokuzitu
 
-        ' Column 0 holds the place, so column N is race N; a click on column 0 gives race 0, shown
-        ' as "0R".
+        ' Column 0 holds the place, so column N is race N; a click on column 0 loads no race.
         Dim wNum As Integer = wGridYokuzitu.CurrentCell.ColumnIndex
+        If wNum = 0 Then Exit Sub
 
         '場所を取り出し
         Dim wBasyo As String = gridYokuzitu.Item(0, wGridYokuzitu.CurrentCell.RowIndex).Value
@@ -51,6 +51,7 @@ Public Class frm01Kaisai
         Dim wGridHonzitu As DataGridView = gridHonzitu
 
         Dim wNum As Integer = wGridHonzitu.CurrentCell.ColumnIndex
+        If wNum = 0 Then Exit Sub
 
         '場所を取り出し
         Dim wBasyo As String = gridHonzitu.Item(0, wGridHonzitu.CurrentCell.RowIndex).Value
@@ -86,6 +87,7 @@ Public Class frm01Kaisai
         Dim wGridHonzitu As DataGridView = DataGridView1
 
         Dim wNum As Integer = wGridHonzitu.CurrentCell.ColumnIndex
+        If wNum = 0 Then Exit Sub
 
         '場所を取り出し
         Dim wBasyo As String = DataGridView1.Item(0, wGridHonzitu.CurrentCell.RowIndex).Value

@@ -45,10 +45,20 @@ Public Class KaisaiTests
                    Assert.Equal("Ｊ東京", kaisai.DataGridView1(0, 0).Value)
                    Assert.Equal("Ｊ阪神", kaisai.DataGridView1(0, 1).Value)
                    Assert.Equal("1R", kaisai.DataGridView1(1, 0).Value)
+                   ' The venue's own cell reads no race.
+                   Dim before = R_code
+                   Ui.Messages.Clear()
+                   ClickCell(kaisai.gridHonzitu, 0, 1)
+                   Assert.Equal(before, R_code)
+                   Assert.Empty(Ui.Messages)
                    ClickCell(kaisai.gridHonzitu, 1, 1)
                    Assert.Equal("園田", R_zyo)
                    Assert.Equal(4, R_tousuu)
                    Assert.Equal("園田", My.MyProject.Forms.frm00Main.cmbTarZyo.Text)
+                   ' A day without meetings lists none.
+                   kaisai = OpenAtTheSampleDay()
+                   kaisai.butZenzitu.PerformClick()
+                   Assert.Equal(0, kaisai.gridHonzitu.RowCount)
                End Sub)
     End Sub
 
