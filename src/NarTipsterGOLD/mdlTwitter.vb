@@ -33,6 +33,7 @@ Module mdlTwitter
             Call subKextukaZyoIhiran()
             '各場 回収率成績
             frm07Kextuka.Refresh()
+            Call outfrm07KextukaToJpeg("C:\VB\Shop\TwitterZenba\kextuka-ichiran")
             ' The course index in the file name keeps each course's image distinct.
             System.IO.File.Copy("C:\VB\Shop\TwitterZenba\kextuka-ichiran.jpg", "C:\VB\Shop\Temp\" & c & "ichiranzyo.jpg")
 
@@ -138,6 +139,7 @@ Module mdlTwitter
             ' ReDim zeroes all six marks for each race, so a null R_ana6 leaves 0 instead of the
             ' previous race's horse.
             ReDim hyoka(6) '評価の行列を再定義
+            If rs.EOF = False Then
             hyoka(1) = rs.Fields("R_ana1").Value
             hyoka(2) = rs.Fields("R_ana2").Value
             hyoka(3) = rs.Fields("R_ana3").Value
@@ -145,6 +147,7 @@ Module mdlTwitter
             hyoka(5) = rs.Fields("R_ana5").Value
             If IsDBNull(rs.Fields("R_ana6").Value) = False Then
                 hyoka(6) = rs.Fields("R_ana6").Value
+            End If
             End If
 
             sql = "SELECT * FROM T_RanaUmaNew WHERE R_code = '" & Replace(strRcode, "'", "''") & "'"
@@ -216,7 +219,7 @@ Module mdlTwitter
             If (tansyo(c) > 0 And taisyo(c) = "") Then
                 tarCount += 1
             End If
-            If sirusi(c, 1) = "◎" Then
+            If sirusi(c, 1) = "◎" And tansyo(c) > 0 And taisyo(c) = "" Then
                 sumHaitou += tansyo(c)
                 tekicyuCount += 1
             End If
