@@ -74,7 +74,7 @@ Module Mod_34_04_YouTubeTextupanNew
             strBuf = strBuf & .Label3.Text & "しています。" & vbCrLf
             If .TextBox12.Text <> "" Then
                 strBuf = strBuf & "指数がピークとなっているところは、"
-                strBuf = strBuf & .TextBox12.Text
+                strBuf = strBuf & .TextBox12.Text.TrimEnd("、"c)
                 strBuf = strBuf & "の競馬です。" & vbCrLf
             End If
             strBuf = strBuf & Mid(.ComboBox8.Text, 3, 100) & vbCrLf
@@ -118,10 +118,10 @@ Module Mod_34_04_YouTubeTextupanNew
 
         'ファイルに書き込み
         Dim Fname As String = "\" & R_zyo & Format(R_no, "00") & "R.txt"
-        ' The writer appends, so running again for the same race adds another copy to the file.
+        ' The writer overwrites, so running again for the same race replaces the file.
         ' Format(R_no, "00") pads the number, so race 5 gives "05R.txt". The folder must already
         ' exist, because StreamWriter does not create it.
-        Dim objWriter As New System.IO.StreamWriter(tarDirectori & Fname, True, System.Text.Encoding.UTF8)
+        Dim objWriter As New System.IO.StreamWriter(tarDirectori & Fname, False, System.Text.Encoding.UTF8)
 
         objWriter.WriteLine(strBuf)
         ' Closing flushes the text before the file is opened below.
@@ -207,7 +207,7 @@ Module Mod_34_04_YouTubeTextupanNew
     ''' Handles a click on the rating graph for the step shown in ComboBox1. A click hits run i when
     ''' X is strictly within 6 of graphX(i) and U_zyo is not empty, with lngMaxRireki included. The
     ''' first four steps take only the first hit and then move ComboBox1 on by one, even when
-    ''' nothing was hit.
+    ''' nothing was hit; the peak step moves on only once TextBox3 holds a value.
     ''' </summary>
     Public Sub subYouTubeGraphClickTetupan(ByVal X As Single, ByVal Y As Single)
         Dim i As Integer
@@ -236,14 +236,14 @@ Module Mod_34_04_YouTubeTextupanNew
                                 If U_sisuu(U_no, i) - baseSisuu > 0 Then
                                     strBuf = strBuf & "黄色線を/" & Format(U_sisuu(U_no, i) - baseSisuu, "##") & "上回っています。"
                                 Else
-                                    strBuf = strBuf & "黄色線を/" & Format(baseSisuu - U_sisuu(U_no, i), "##") & "下回っています。"
+                                    strBuf = strBuf & "黄色線を/" & Format(baseSisuu - U_sisuu(U_no, i), "##0") & "下回っています。"
                                 End If
                             Else
                                 strBuf = CInt(Mid(Format(U_date(U_no, i), "MMdd"), 1, 2)) & "月の指数の" & Format(U_sisuu(U_no, i), "##") & "で、"
                                 If U_sisuu(U_no, i) - baseSisuu > 0 Then
                                     strBuf = strBuf & "黄色線を/" & Format(U_sisuu(U_no, i) - baseSisuu, "##") & "上回っています。"
                                 Else
-                                    strBuf = strBuf & "黄色線を/" & Format(baseSisuu - U_sisuu(U_no, i), "##") & "下回っています。"
+                                    strBuf = strBuf & "黄色線を/" & Format(baseSisuu - U_sisuu(U_no, i), "##0") & "下回っています。"
                                 End If
                             End If
 
@@ -258,7 +258,9 @@ Module Mod_34_04_YouTubeTextupanNew
                         End If
                     End If
                 Next
-                frm14YouTubeTextupanComent.ComboBox1.SelectedIndex = frm14YouTubeTextupanComent.ComboBox1.SelectedIndex + 1
+                If frm14YouTubeTextupanComent.TextBox3.Text <> "" Then
+                    frm14YouTubeTextupanComent.ComboBox1.SelectedIndex = frm14YouTubeTextupanComent.ComboBox1.SelectedIndex + 1
+                End If
             Case "本命馬最低指数"
                 For i = 0 To lngMaxRireki
                     If U_zyo(U_no, i) <> "" Then
@@ -425,6 +427,7 @@ Module Mod_34_04_YouTubeTextupanNew
                         ZensouBun = "後ろ目からの差しが良いタイプ"
                 End Select
 
+                If strGraphClick(1) = "" Or strGraphClick(2) = "" Then Exit Select
                 strGraphClick(0) = "指数の青線がピークとなっているところを見ていくと" & vbCrLf
                 ' Drops the trailing "、". At least one clicked run is needed: on an empty string
                 ' the length is -1 and Mid throws.
@@ -445,10 +448,11 @@ Module Mod_34_04_YouTubeTextupanNew
                     frm14YouTubeTextupanComent.TextBox12.Text = strGraphClick(2)
                 End If
             ' Unlike the steps above, there is no Exit For, and strGraphClick(1) is replaced
-            ' rather than appended, so the last hit wins. With no hit, its earlier content is
-            ' added again. This also discards the list built by the 距離適性・展開 step, and ComboBox1 is
+            ' rather than appended, so the last hit wins. With no hit, this step adds nothing, while
+            ' the 不適 step adds its earlier content again. This also discards the list built by the 距離適性・展開 step, and ComboBox1 is
             ' not moved on.
             Case "距離適性(適)"
+                Dim blnHit As Boolean = False
                 For i = 0 To lngMaxRireki
                     If U_zyo(U_no, i) <> "" Then
                         If graphX(i) - 6 < X And graphX(i) + 6 > X Then
@@ -457,10 +461,13 @@ Module Mod_34_04_YouTubeTextupanNew
                             Else
                                 strGraphClick(1) = CInt(Mid(Format(U_date(U_no, i), "MMdd"), 1, 2)) & "月の" & U_kyori(U_no, i) & "では好指数をマークしています。"
                             End If
+                            blnHit = True
                         End If
                     End If
                 Next
-                frm14YouTubeTextupanComent.TextBox11.Text = frm14YouTubeTextupanComent.TextBox11.Text & vbCrLf & strGraphClick(1)
+                If blnHit Then
+                    frm14YouTubeTextupanComent.TextBox11.Text = frm14YouTubeTextupanComent.TextBox11.Text & vbCrLf & strGraphClick(1)
+                End If
             Case "距離適性(不適)"
                 For i = 0 To lngMaxRireki
                     If U_zyo(U_no, i) <> "" Then
