@@ -46,6 +46,7 @@ Module Module1
         wc.Dispose()
         Exit Function
 er01:
+        If Not IsNothing(wc) Then wc.Dispose()
         FunWebRead = "err"
     End Function
 
