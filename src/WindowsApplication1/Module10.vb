@@ -169,6 +169,11 @@ Module Module10
 
                 If U_3f(r, i) > 0 And U_AveTime(r, i) > 0 Then
                     hutan = U_hutan(r, i) - 55
+                    If Left(U_zyo(r, i), 1) = "Ｊ" Then
+                        ZyoKin = 15.6
+                    Else
+                        ZyoKin = 0
+                    End If
                     ' The standard time is scaled to 600 m. Standard 72.0 at 1200 m gives 36.0,
                     ' and a closing 35.5 gives 0.625*10+40 = 46.25 before the offset and weight
                     ' terms.
