@@ -268,9 +268,9 @@ err_Renamed:
 
 
         For i = 1 To lngMaxRireki
-            If U_sisuu(tarNo, i) <> 0 And U_sisuu3f(tarNo, i) <> 0 And U_date(tarNo, i) < R_date Then
+            If U_sisuu(tarNo, i) <> 0 And U_date(tarNo, i) < R_date Then
                 ' Blends only when the 3f index is higher. Example: 60 and 80 give 18 + 56 = 74.
-                If U_sisuu3f(tarNo, i) > U_sisuu(tarNo, i) Then
+                If U_sisuu3f(tarNo, i) <> 0 And U_sisuu3f(tarNo, i) > U_sisuu(tarNo, i) Then
                     U_sisuu02(tarNo, i) = U_sisuu(tarNo, i) * 0.3 + U_sisuu3f(tarNo, i) * 0.7
                 Else
                     U_sisuu02(tarNo, i) = U_sisuu(tarNo, i)
@@ -369,7 +369,7 @@ err_Renamed:
         For i = 1 To lngMaxRireki
             If DateDiff(DateInterval.Day, U_date(tarNo, i), R_date) < tarKikan And U_sisuu(tarNo, i) <> 0 And U_date(tarNo, i) < R_date Then
                 ' spNum counts how often the maximum rose, not how many runs qualified.
-                If U_sisuu(tarNo, i) > spMaxVal Then
+                If U_sisuu02(tarNo, i) > spMaxVal Then
                     spNum = spNum + 1
                     spMaxVal = U_sisuu02(tarNo, i)
                 End If
