@@ -95,7 +95,11 @@ Module Module12
                     & Left(U_rname(U_no, retu), 10) & vbCrLf & U_cyaku(U_no, retu) & "/" & U_tousuu(U_no, retu) & " " & U_ninki(U_no, retu) & "人 " & U_kisyu(U_no, retu) & " " & Format(U_hutan(U_no, retu), "00.0") & vbCrLf _
                     & strZenhanArray(1) & "(" & U_cyakusa(U_no, retu) & ")  " & strZenhanArray(2)
                     grDetail.DrawString(strAns, fontMM, Brushes.Black, 1, 1)
+                    grDetail.Dispose()
+                    fontMM.Dispose()
+                    Dim oldDetailImage As Image = frm00Main.PictureDetail.Image
                     frm00Main.PictureDetail.Image = grCanvas
+                    If oldDetailImage IsNot Nothing Then oldDetailImage.Dispose()
                     Exit Do
                 Else
                     ' Every checked entry that misses hides the panel; it is shown again only
@@ -324,6 +328,10 @@ Module Module12
             g2.FillEllipse(Brushes.Green, X1 - shift / 2 + 3, Y1 - shift / 2, shift, shift)
             g2.DrawString("SP指数:芝", fnt, Brushes.Green, X1 + shift + 2, Y1 - 5)
 
+            penLBlu.Dispose()
+            penLGr.Dispose()
+            penWaku.Dispose()
+            fnt.Dispose()
         Next
 
         On Error GoTo 0
@@ -387,6 +395,8 @@ Module Module12
 
             gyo += 1
         Loop
+        pen1.Dispose()
+        fnt.Dispose()
 
         On Error GoTo 0
         Exit Sub
@@ -427,7 +437,7 @@ L0:
                     End If
                     Y1 = Sy + Gh * ((100 - tmpTuka) / 100)
 
-                    g.DrawRectangle(pen1, X1 - shift / 2, Y1 - shift / 2, shift, shift)
+                    If U_tuka(U_no, 1, retu) > 0 Then g.DrawRectangle(pen1, X1 - shift / 2, Y1 - shift / 2, shift, shift)
                 End If
             End If
             retu += 1
@@ -446,6 +456,9 @@ L0:
         Loop
 
         g2.DrawString("一角通過", font02, Brushes.Crimson, 0, 0)
+        pen1.Dispose()
+        fnt.Dispose()
+        font02.Dispose()
 
 
         On Error GoTo 0
@@ -498,6 +511,8 @@ L0:
             g2.DrawString(gyo & "枠", fnt, Brushes.LightSeaGreen, X1 + shift + 2, Y1 - 5)
             gyo += 1
         Loop
+        pen1.Dispose()
+        fnt.Dispose()
 
 
         On Error GoTo 0
@@ -563,6 +578,8 @@ L0:
 
             gyo += 5
         Loop
+        pen3.Dispose()
+        fnt.Dispose()
 
         On Error GoTo 0
         Exit Sub
@@ -611,6 +628,8 @@ L0:
             g2.DrawString(gyo & "m", fnt, Brushes.DarkViolet, X1 + shift + 2, Y1 - 5)
             gyo += 100
         Loop
+        pen1.Dispose()
+        fnt.Dispose()
 
 
         On Error GoTo 0
@@ -667,6 +686,8 @@ L0:
             g2.DrawString(gyo & "着", fnt, Brushes.Pink, X1 + shift + 2, Y1 - 5)
             gyo += 1
         Loop
+        pen2.Dispose()
+        fnt.Dispose()
 
 
         On Error GoTo 0
@@ -702,6 +723,7 @@ L0:
             U_kyakusitu(U_no, 0)
 
         g.DrawString(strChoben, fnt, Brushes.Black, Sx, 0)
+        fnt.Dispose()
 
         On Error GoTo 0
     End Sub
@@ -775,6 +797,9 @@ L0:
         Y1 = Sy + Gh * 19 / 20
         g2.DrawEllipse(pen5, X1 - shift / 2 + 3, Y1 - shift / 2, shift, shift)
         g2.DrawString("上り指数", fnt, Brushes.Blue, X1 + shift + 2, Y1 - 5)
+        pen3.Dispose()
+        pen5.Dispose()
+        fnt.Dispose()
 
 
         On Error GoTo 0
@@ -876,6 +901,9 @@ L0:
         Y1 = Sy + Gh * 18 / 20
         g2.FillEllipse(Brushes.Green, X1 - shift / 2 + 3, Y1 - shift / 2, shift, shift)
         g2.DrawString("SP指数:芝", fnt, Brushes.Green, X1 + shift + 2, Y1 - 5)
+        pen1.Dispose()
+        pen5.Dispose()
+        fnt.Dispose()
 
         On Error GoTo 0
     End Sub
@@ -950,7 +978,7 @@ L0:
         retu = 6
         gyo = 0
         ' There are seven date labels, 70 days apart, matching the x mapping: gyo 0 is R_date -
-        ' 420 - GraphShift and gyo 6 is R_date - GraphShift. The last label moves 10 px further
+        ' 420 + GraphShift and gyo 6 is R_date + GraphShift. The last label moves 10 px further
         ' left when GraphShift is 0, and 10 px right otherwise.
         Do Until gyo > retu
             Dim tmpGraphShift As Long
@@ -965,7 +993,7 @@ L0:
             End If
             X1 = Sx + Gw / retu * gyo - 10 - tmpGraphShift
             Y1 = Sy + Gh + 5
-            g.DrawString(Format(R_date.AddDays(-420 + 70 * gyo - GraphShift), "M/d"), fnt, Brushes.Black, X1, Y1)
+            g.DrawString(Format(R_date.AddDays(-420 + 70 * gyo + GraphShift), "M/d"), fnt, Brushes.Black, X1, Y1)
             gyo += 1
         Loop
 
@@ -979,6 +1007,10 @@ L0:
         Dim pen3 As Pen = New Pen(Color.Yellow, 3) 'ペンを作成
         pen2.DashStyle = Drawing2D.DashStyle.Dot
         g.DrawLine(pen3, X1, Y1, X2, Y1)
+        pen1.Dispose()
+        pen2.Dispose()
+        pen3.Dispose()
+        fnt.Dispose()
 
     End Sub
 
