@@ -71,7 +71,7 @@ Module Module13
             frm00Main.DataGridView1.Item(2, i).Style.WrapMode = DataGridViewTriState.False
             frm00Main.DataGridView1.Item(3, i).Value = U_name(i)
             frm00Main.DataGridView1.Item(3, i).Style.Font = New Font("MSゴシック", 7, FontStyle.Bold)
-            frm00Main.DataGridView1.Item(3, i).Style.Font = New Font("MSゴシック", 7, FontStyle.Underline)
+            frm00Main.DataGridView1.Item(3, i).Style.Font = New Font("MSゴシック", 7, FontStyle.Bold Or FontStyle.Underline)
             frm00Main.DataGridView1.Item(3, i).Style.ForeColor = Color.Blue
             frm00Main.DataGridView1.Item(3, i).Style.WrapMode = DataGridViewTriState.False
             ' The "###" pattern drops decimals with rounding and leaves the cell blank for zero,
