@@ -168,6 +168,8 @@ Module Module14
         For i = 1 To R_tousuu
             frm00Main.gridBunseki.Item(0, i - 1).Value = U_waku(i, 0)
             frm00Main.gridBunseki.Item(0, i - 1).Style.Alignment = DataGridViewContentAlignment.MiddleCenter
+            frm00Main.gridBunseki.Item(0, i - 1).Style.BackColor = Color.Empty
+            frm00Main.gridBunseki.Item(0, i - 1).Style.ForeColor = Color.Empty
             Select Case U_waku(i, 0)
                 Case 1
                 Case 2
@@ -261,6 +263,8 @@ Module Module14
         For i = 1 To R_tousuu
             frm00Main.gridBunsekiT.Item(0, i - 1).Value = U_waku(i, 0)
             frm00Main.gridBunsekiT.Item(0, i - 1).Style.Alignment = DataGridViewContentAlignment.MiddleCenter
+            frm00Main.gridBunsekiT.Item(0, i - 1).Style.BackColor = Color.Empty
+            frm00Main.gridBunsekiT.Item(0, i - 1).Style.ForeColor = Color.Empty
             Select Case U_waku(i, 0)
                 Case 1
                 Case 2
