@@ -32,10 +32,14 @@ Module Module15
                 ' Slot 5 keeps the race distance unrounded.
                 anaKyori(i) = R_kyori
             Else
-                ' Math.Round rounds halves to even, so a distance that is not a multiple of 100
-                ' can give repeated slots. For 1200 the slots run from 800 to 1600 in steps of
-                ' 100. For 1150, slots 3 and 4 both give 1000, and slot 6 gives 1200.
-                anaKyori(i) = Math.Round(R_kyori / 100 + (i - 5)) * 100 '800 900 1000 1100 1200 1300 1400 1500 1600
+                ' Slots below 5 round up and slots above 5 round down, so a distance that is not
+                ' a multiple of 100 gets its nearest neighbours. For 1200 the slots run from 800
+                ' to 1600 in steps of 100. For 1150, slot 4 gives 1100 and slot 6 gives 1200.
+                If i < 5 Then
+                    anaKyori(i) = Math.Ceiling(R_kyori / 100 + (i - 5)) * 100 '800 900 1000 1100
+                Else
+                    anaKyori(i) = Math.Floor(R_kyori / 100 + (i - 5)) * 100 '1300 1400 1500 1600
+                End If
             End If
         Next
 
@@ -221,13 +225,15 @@ errCatch:
                 ' must run once per recompute or the totals double.
                 tempCyaku(i, 5) = tempCyaku(i, 5) + tempCyaku(i, j)
             Next
-            ' With no counted finishes the rate cells are not written, so they keep whatever they
-            ' held before.
+            ' With no counted finishes the rate cells are left blank.
             If tempCyaku(i, 5) > 0 Then
                 ' Example: 2-1-1-4 gives a win rate of 2 / 8 = "25%" and a top-three rate of 4 / 8
                 ' = "50%".
                 frm00Main.gridBunseki.Item(12, i - 1).Value = Format(tempCyaku(i, 1) / tempCyaku(i, 5), "#0%")
                 frm00Main.gridBunseki.Item(13, i - 1).Value = Format((tempCyaku(i, 1) + tempCyaku(i, 2) + tempCyaku(i, 3)) / tempCyaku(i, 5), "#0%")
+            Else
+                frm00Main.gridBunseki.Item(12, i - 1).Value = ""
+                frm00Main.gridBunseki.Item(13, i - 1).Value = ""
             End If
         Next
 
