@@ -83,10 +83,19 @@ Module Module16
     Private Sub downloadClient_DownloadFileCompleted( _
         ByVal sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs)
         'ダウンロードの中止、失敗、成功を知らせる'
-        If e.Cancelled Then
-            Console.WriteLine("キャンセルされました。")
-        ElseIf e.Error IsNot Nothing Then
-            Console.WriteLine("エラー:{0}", e.Error.Message)
+        If e.Cancelled OrElse e.Error IsNot Nothing Then
+            If e.Cancelled Then
+                Console.WriteLine("キャンセルされました。")
+            Else
+                Console.WriteLine("エラー:{0}", e.Error.Message)
+            End If
+            Dim strPartial As String = F_appPath() & "\RaceResult.dat"
+            If System.IO.File.Exists(strPartial) Then
+                System.IO.File.Delete(strPartial)
+            End If
+            booKako = False
+            frm00Main.StatusLabel1.Text = "レース選択ボタンから対象レースを読込んでください   "
+            MsgBox("ダウンロードに失敗しました。")
         Else
             'アプリケーション終了メッセージ
             frm00Main.StatusLabel1.Text = "ダウンロードが完了しました。"
