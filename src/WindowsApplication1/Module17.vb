@@ -37,6 +37,7 @@ Module Module17
         w_cn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0; " & "Data Source=" & fileName & _
                                 ";Persist Security Info=True" & ";Jet OLEDB:Database Password=YOUR_DB_PASSWORD"
         w_Com.Connection = w_cn
+        Try
         w_cn.Open()
         w_Com.CommandText = "ALTER TABLE version ADD aa VARCHAR(10)"
         w_Com.ExecuteNonQuery()
@@ -47,8 +48,10 @@ Module Module17
         w_Com.CommandText = "UPDATE version SET newDate = '" & Format(DateTime.Today, "yyyy-MM-dd") & "'"
         w_Com.ExecuteNonQuery()
 
+        Finally
         w_cn.Close()
         w_cn.Dispose()
+        End Try
 
     End Sub
 
@@ -58,7 +61,7 @@ Module Module17
         Dim tsCom As New OleDbCommand
         Dim goldCn As New OleDbConnection
         Dim goldCom As New OleDbCommand
-        Dim w_DR_SisuuInfo As OleDbDataReader
+        Dim w_DR_SisuuInfo As OleDbDataReader = Nothing
         Dim strSQL As String
         Dim tsFile As String = Mid$(F_myPath(), 1, 1) & ":\VB\NarTipsterMax\Tipster_data.dat"
         Dim iCount As Integer
@@ -69,6 +72,7 @@ Module Module17
                                 ";Persist Security Info=True" & ";Jet OLEDB:Database Password=YOUR_DB_PASSWORD"
         tsCom.Connection = tsCn
         goldCom.Connection = goldCn
+        Try
         tsCn.Open()
         goldCn.Open()
 
@@ -103,10 +107,12 @@ Module Module17
                 goldCom.ExecuteNonQuery()
             End If
         Loop
-        w_DR_SisuuInfo.Close()
+        Finally
+        If w_DR_SisuuInfo IsNot Nothing Then w_DR_SisuuInfo.Close()
 
         tsCn.Close()
         goldCn.Close()
+        End Try
 
     End Sub
 
