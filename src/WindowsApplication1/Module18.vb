@@ -61,6 +61,7 @@ Module Module18
                 yosouZyunkai()
             End If
         Next
+        booKikanZyunkai = False
     End Sub
 
     '予想PDF作成
@@ -72,6 +73,9 @@ Module Module18
         pdfDirectori = Mid(F_myPath(), 1, 1) & ":\VB\NarTipsterGOLD"
         tarDate = CDate(frm02Kanri.TextBox1.Text)
         strYoubi = F_chengeYoubi(tarDate)
+        IO.Directory.CreateDirectory(pdfDirectori & "\PDF\出力")
+        IO.Directory.CreateDirectory(pdfDirectori & "\PDF\" & Format(tarDate, "yyMMdd"))
+        IO.Directory.CreateDirectory(tarDirectori & "\認証\" & Format(tarDate, "yyMMdd"))
 
         '場名を漢字２文字に合わせる
         Dim inBa As String
@@ -93,7 +97,7 @@ Module Module18
         frm02Kanri.Close()
 
         For inRaceNo = 1 To 12
-            inCount = 0
+            Module18.inCount = 0
             booZyunkai = True
             If funRaceRead(inBa, tarDate, inRaceNo) Then
                 WebOut()                'Web格作成
@@ -249,6 +253,7 @@ Module Module18
         Loop
         rsRO.Close()
         dbCon01.Close()
+        Dim booKaku As Boolean = frm02Kanri.CheckBox1.Checked
         frm02Kanri.Close()
         ' Starts at 1 to skip ibaName(0), which holds no venue.
         Dim zero As Long = 1
@@ -277,7 +282,7 @@ Module Module18
                     db書込み()
                     ' WriteDBKaku reassigns the shared R_code, so it has to stay after db書込み,
                     ' which stores the race under R_code.
-                    If frm02Kanri.CheckBox1.Checked Then WriteDBKaku()   '格をDBに書き込み
+                    If booKaku Then WriteDBKaku()   '格をDBに書き込み
                     outJpegBacyu(pdfDirectori & "\PDF\出力\bacyu" & Format(inRaceNo, "00") & ".jpg")
                     outJpegGraph(pdfDirectori & "\PDF\出力\graph" & Format(inRaceNo, "00") & ".jpg")
                     ' After the loop this holds the highest race number read, passed as the page
@@ -530,8 +535,8 @@ Module Module18
 
     '推奨馬券の作成
     Private Sub suisyo()
-        ' Appends to strSuisyo, which is cleared per day only by yosouKikanZyunkai.
-        strSuisyo = strSuisyo & "地方競馬「本日の鉄板レース・推奨馬券」" & vbCrLf
+        ' Starts strSuisyo afresh for the day being processed.
+        strSuisyo = "地方競馬「本日の鉄板レース・推奨馬券」" & vbCrLf
         strSuisyo = strSuisyo & vbCrLf
         Dim cn As New OleDbConnection    'コネクションオブジェクトの変数宣言&インスタンス生成
         Dim cm As New OleDbCommand       'コマンドオブジェクトの変数宣言&インスタンス生成
@@ -894,7 +899,7 @@ Module Module18
         jraHtml = jraHtml & "</HTML>"
         '---------------------------------------
 
-        myComment = Left(myComment, Len(myComment) - 1)
+        If Len(myComment) > 0 Then myComment = Left(myComment, Len(myComment) - 1)
         Dim tempSuisyo As String
         ' Puts a line break before each "■" header so the plain-text recommendations keep their
         ' sections in HTML.
@@ -935,7 +940,7 @@ Module Module18
         szCmdLine = "a " & opt & " """ & TargetFileName & """ """ & SourceFileName & """"
         szAns = ""
         ' The output buffer is empty and its size 0, so no message text comes back.
-        Unlha(hWnd, szCmdLine, szAns, Len(szAns))
+        If Unlha(hWnd, szCmdLine, szAns, Len(szAns)) <> 0 Then MsgBox("圧縮エラー")
         On Error GoTo 0
         Exit Sub
 L0:
