@@ -35,6 +35,7 @@ Module Module19
         vExe.Document = pd
         ' Printing happens only when the page setup dialog is confirmed.
         If vExe.ShowDialog() = DialogResult.OK Then
+            printingPosition = 1
             pd.Print()
         End If
 
@@ -63,22 +64,23 @@ Module Module19
         pFont1 = New Font("MS UI Gothic", 6)
         toiki = frm00Main.Label1.Text
         e.Graphics.DrawString(toiki, pFont1, Brushes.Black, e.MarginBounds.Left, e.MarginBounds.Top)
-        For i = 1 To R_tousuu
+        pFont1.Dispose()
+        For i = printingPosition To Math.Min(R_tousuu, printingPosition + 15)
             drawGraph(i)
-            Select Case i
+            Select Case ((i - 1) Mod 16) + 1
                 Case 1, 2, 3, 4
-                    xPos = e.MarginBounds.Left + (w * (i - 1))
+                    xPos = e.MarginBounds.Left + (w * ((i - 1) Mod 4))
                     ' Charts start 10 units down so that the 6-point heading line stays clear.
                     yPos = e.MarginBounds.Top + offset
                 Case 5, 6, 7, 8
                     ' Runner 6 goes in row 1, column 1: x = Left + w, y = Top + h + 10.
-                    xPos = e.MarginBounds.Left + (w * (i - 5))
+                    xPos = e.MarginBounds.Left + (w * ((i - 1) Mod 4))
                     yPos = e.MarginBounds.Top + (h * 1) + offset
                 Case 9, 10, 11, 12
-                    xPos = e.MarginBounds.Left + (w * (i - 9))
+                    xPos = e.MarginBounds.Left + (w * ((i - 1) Mod 4))
                     yPos = e.MarginBounds.Top + (h * 2) + offset
                 Case 13, 14, 15, 16
-                    xPos = e.MarginBounds.Left + (w * (i - 13))
+                    xPos = e.MarginBounds.Left + (w * ((i - 1) Mod 4))
                     yPos = e.MarginBounds.Top + (h * 3) + offset
             End Select
 
@@ -90,7 +92,8 @@ Module Module19
             e.Graphics.DrawImage(gagb1, xPos, yPos, w, h)
         Next
         'ページの描画が終了したとき
-        e.HasMorePages = False 'もう印刷するページがないとき
+        printingPosition += 16
+        e.HasMorePages = (printingPosition <= R_tousuu) '残りの馬がいるときは次のページへ
         Exit Sub
 
     End Sub
