@@ -174,6 +174,8 @@ Lavel1:
                 frm00Main.gridTaisen.Item(0, i - 1).Value = U_waku(i, 0)
                 frm00Main.gridTaisen.Item(0, i - 1).Style.Alignment = DataGridViewContentAlignment.MiddleCenter
 
+                frm00Main.gridTaisen.Item(0, i - 1).Style.BackColor = Color.Empty
+                frm00Main.gridTaisen.Item(0, i - 1).Style.ForeColor = Color.Empty
                 Select Case U_waku(i, 0)
                     ' Frame 1 keeps the default cell colours.
                     Case 1
