@@ -81,6 +81,7 @@ Module Module22
 
         ' FileMode.Create overwrites an existing report for the same venue and number.
         fs = New FileStream(tate, FileMode.Create, FileAccess.Write)
+        Try
 
 
         'Document オブジェクトと FileStream オブジェクトの関連付けの設定
@@ -193,8 +194,11 @@ Module Module22
 
         Next
 
+        Finally
         'Document オブジェクトのクローズ
-        doc.Close()
+        If doc.IsOpen() Then doc.Close()
+        fs.Close()
+        End Try
 
     End Sub
 
@@ -240,6 +244,7 @@ Module Module22
 
         Dim doc As Document = New Document(PageSize.A4.Rotate) '回転
         Dim fs As FileStream = New System.IO.FileStream(tarFileName, System.IO.FileMode.Create, System.IO.FileAccess.Write)
+        Try
         Dim image As iTextSharp.text.Image
         Call PdfWriter.GetInstance(doc, fs)
         Call doc.Open()
@@ -250,7 +255,10 @@ Module Module22
         image.ScalePercent(27)
         Call doc.Add(image)
 
-        Call doc.Close()
+        Finally
+        If doc.IsOpen() Then doc.Close()
+        fs.Close()
+        End Try
 
     End Sub
 
@@ -258,6 +266,7 @@ Module Module22
 
         Dim doc As Document = New Document(PageSize.A4.Rotate) '回転
         Dim fs As FileStream = New System.IO.FileStream(tarFileName, System.IO.FileMode.Create, System.IO.FileAccess.Write)
+        Try
         Dim image As iTextSharp.text.Image
         Call PdfWriter.GetInstance(doc, fs)
         Call doc.Open()
@@ -268,7 +277,10 @@ Module Module22
         image.ScalePercent(26)
         Call doc.Add(image)
 
-        Call doc.Close()
+        Finally
+        If doc.IsOpen() Then doc.Close()
+        fs.Close()
+        End Try
 
     End Sub
 
