@@ -96,7 +96,9 @@ Module Module23
 
                 ' Each chart file is named strKaiZyo, then the race and horse numbers as two
                 ' digits each; race 5, horse 3 ends in "0503.bmp". A missing file throws here.
-                g.DrawImage(Image.FromFile(strJarFolder & strKaiZyo(i) & Format(intRno(i), "00") & Format(j, "00") & ".bmp"), xx, yy, w0, h0)
+                Using img As Image = Image.FromFile(strJarFolder & strKaiZyo(i) & Format(intRno(i), "00") & Format(j, "00") & ".bmp")
+                    g.DrawImage(img, xx, yy, w0, h0)
+                End Using
             Next
         Else
             ' Over 16 horses, cells are 600 by 414 (2070 / 5). Only the first four rows, horses 1
@@ -123,7 +125,9 @@ Module Module23
                         yy = h0 * 3 + yMoto
                 End Select
 
-                g.DrawImage(Image.FromFile(strJarFolder & strKaiZyo(i) & Format(intRno(i), "00") & Format(j, "00") & ".bmp"), xx, yy, w0, h0)
+                Using img As Image = Image.FromFile(strJarFolder & strKaiZyo(i) & Format(intRno(i), "00") & Format(j, "00") & ".bmp")
+                    g.DrawImage(img, xx, yy, w0, h0)
+                End Using
             Next
         End If
 
@@ -142,17 +146,23 @@ Module Module23
             End If
         End With
 
+        g.Dispose()
         bmp.Dispose()
     End Sub
 
     Private Sub readKaisai()
         Dim i As Integer
+        Array.Clear(strKaiZyo, 0, strKaiZyo.Length)
+        Array.Clear(intRno, 0, intRno.Length)
+        Array.Clear(intRtousuu, 0, intRtousuu.Length)
+        Array.Clear(strInfo, 0, strInfo.Length)
 
         'ファイル読込
         Dim sr As New System.IO.StreamReader(strJarFolder & "00.csv", _
           System.Text.Encoding.GetEncoding("shift_jis"))
 
         'ファイルの末尾まで読み込む
+        Try
         Dim line As String = sr.ReadLine()
         ' Reading stops at the first blank line or at end of file, since a Nothing line compares
         ' equal to "".
@@ -173,7 +183,9 @@ Module Module23
         Loop
 
         '閉じる
+        Finally
         sr.Close()
+        End Try
     End Sub
 
 End Module
