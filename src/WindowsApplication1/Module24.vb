@@ -37,6 +37,7 @@ Module Module24
         doc.AddAuthor("Caldaria/地方競馬予想屋君")
         ''文書を開く
         doc.Open()
+        Try
 
         '日本語のフォント
         Dim fontGothic As Font
@@ -108,7 +109,13 @@ Module Module24
             End If
         Next
 
-        doc.Close()
+        Finally
+            Try
+                doc.Close()
+            Finally
+                fs.Close()
+            End Try
+        End Try
     End Sub
 
     Private Sub readKaisai()
@@ -120,6 +127,7 @@ Module Module24
 
         'ファイルの末尾まで読み込む
         Dim line As String = sr.ReadLine()
+        Array.Clear(strKaiZyo, 0, strKaiZyo.Length)
         Do While line <> ""
             i = i + 1
             'ここでlineを処理する
