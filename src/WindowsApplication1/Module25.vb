@@ -51,6 +51,8 @@ Module Module25
             frm00Main.gridTaisenUma(0, U - 1).Style.Alignment = DataGridViewContentAlignment.MiddleCenter
             ' Frame 1 keeps the default colours, and a frame number outside 1 to 8 also keeps
             ' them.
+            frm00Main.gridTaisenUma(0, U - 1).Style.BackColor = Color.Empty
+            frm00Main.gridTaisenUma(0, U - 1).Style.ForeColor = Color.Empty
             Select Case (U_waku(U, 0))
                 Case 1
                 Case 2
