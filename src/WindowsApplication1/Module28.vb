@@ -21,6 +21,10 @@ Module Module28
 
         zyoCode = Format(tarDate, "yyyyMMdd") & F_Convert_zyocode(tarZyo.Trim)
         pos = InStr(strHtml, zyoCode, vbTextCompare)
+        If pos = 0 Then
+            funSyutuReadRakuten = False
+            Exit Function
+        End If
         ' The six characters right after date plus venue code on the list page complete the race
         ' ID. For example, "20150829" & venue code & these six & "05" addresses race 5.
         Dim sCode As String = Mid(strHtml, pos + Len(zyoCode), 6)
