@@ -63,7 +63,12 @@ Module Module3
             g.DrawImage(frm00Main.Picture1.Image, gdx, gdy, graphWidth, graphHeight)
         Next
 
+        g.Dispose()
+        font.Dispose()
+
+        Dim oldImage As Image = frm00Main.PictureGraphAll.Image
         frm00Main.PictureGraphAll.Image = bmp
+        If oldImage IsNot Nothing Then oldImage.Dispose()
 
         ' The combined image is kept hidden and is only read when it is saved.
         frm00Main.PictureGraphAll.Visible = False
