@@ -172,6 +172,8 @@ Module Module30
         dbCon01.BeginTrans()
         Dim tmpCnt As Integer
 
+        Try
+
         Do While dbRs.EOF = False
             nNowCnt += 1
 
@@ -225,6 +227,12 @@ Module Module30
             dbRs.MoveNext()
         Loop
         dbCon01.CommitTrans()
+        Catch
+            dbCon01.RollbackTrans()
+            If dbRs02.State <> ObjectStateEnum.adStateClosed Then dbRs02.Close()
+            If dbRs.State <> ObjectStateEnum.adStateClosed Then dbRs.Close()
+            Throw
+        End Try
         dbRs.Close()
     End Sub
     '======================================================================================
@@ -248,20 +256,20 @@ Module Module30
         Dim nNowCnt As Integer = 0
         Dim sinkyu As Long
 
-        Select Case dbRs.Fields("R_zyo").Value
-            Case "園田", "姫路"
-                If dbRs.Fields("R_date").Value > CDate("2009/3/31") Then
-                    sinkyu = 1
-                Else
-                    sinkyu = 0
-                End If
-            Case Else
-                sinkyu = 1
-        End Select
-
 
         Do While dbRs.EOF = False
             nNowCnt += 1
+
+            Select Case dbRs.Fields("R_zyo").Value
+                Case "園田", "姫路"
+                    If dbRs.Fields("R_date").Value > CDate("2009/3/31") Then
+                        sinkyu = 1
+                    Else
+                        sinkyu = 0
+                    End If
+                Case Else
+                    sinkyu = 1
+            End Select
 
             '------実行状態の表示
             frm02Kanri.StatusLabel1.Text = "馬場指数作成　3/4 " & nNowCnt & "/" & nAllCnt
@@ -285,7 +293,7 @@ Module Module30
 
                 dbRs02.Open(strSQL, dbCon03, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
 
-                If (dbRs02.Fields("A_time").Value Is System.DBNull.Value) Then
+                If dbRs02.EOF OrElse (dbRs02.Fields("A_time").Value Is System.DBNull.Value) Then
                     dbRs.Fields("R_sisuu").Value = 0
                     dbRs.Update()
 
@@ -405,7 +413,7 @@ Module Module30
             ' values.
             If (TaiKei > 0) Then
                 dbRs.Fields("S_taisyo").Value = TaiKei
-                dbRs.Fields("S_sisuu").Value = tmpSisuu / TaiKei
+                dbRs.Fields("S_sisuu").Value = cyokyosisisuu
             End If
 
             dbRs02.Close()
