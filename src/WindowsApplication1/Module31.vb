@@ -41,8 +41,8 @@ Module Module31
             If mojiretu <> "Ｊ" Then
 
                 If Not IsDBNull(Rs1.Fields("R_class02").Value) Then
-                    If Not IsDBNull(Rs1.Fields("R_class").Value) Then
-                        If Rs1.Fields("R_class").Value IsNot "" Then
+                    If Not IsDBNull(Rs1.Fields("R_class02").Value) Then
+                        If Rs1.Fields("R_class02").Value <> "" Then
                             ' For 名古 and 笠松 a digit in the third place keeps three characters, so
                             ' "C12" stays "C12" while "S1特" becomes "S1".
                             Select Case Rs1.Fields("R_zyo").Value
@@ -69,7 +69,7 @@ Module Module31
                 Else
                     'R_class02 がヌル の時はR_class を統合する
                     If Not IsDBNull(Rs1.Fields("R_class").Value) Then
-                        If Rs1.Fields("R_class").Value IsNot "" Then
+                        If Rs1.Fields("R_class").Value <> "" Then
                             ' Both branches copy the first two characters of R_class, so the venue
                             ' does not change the result.
                             Select Case R_zyo
