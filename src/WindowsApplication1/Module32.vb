@@ -27,6 +27,7 @@ Module Module32
                 .RowHeadersVisible = False
 
                 ' This leaves room for 199 date and venue rows below the header row.
+                .Rows.Clear()
                 .RowCount = 200
                 .ColumnCount = 14
                 For c_Days = 0 To .ColumnCount - 1
