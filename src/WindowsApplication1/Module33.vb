@@ -55,6 +55,8 @@ Module Module33
             ' Post 1 keeps the default cell colours. Every other post sets its own background.
             Select Case U_waku(j, 0)
                 Case 1
+                    frm00Main.gridSenko(0, j - 1).Style.BackColor = Color.Empty
+                    frm00Main.gridSenko(0, j - 1).Style.ForeColor = Color.Empty
                 Case 2
                     frm00Main.gridSenko(0, j - 1).Style.BackColor = Color.Black
                     frm00Main.gridSenko(0, j - 1).Style.ForeColor = Color.White
@@ -304,7 +306,10 @@ ErrorHandler:
                 Next wd_Int
             Next wd_Kyakusitu
 
+            g.Dispose()
+            Dim oldImage As Image = .PicCorner.Image
             .PicCorner.Image = picBuf
+            If oldImage IsNot Nothing Then oldImage.Dispose()
             ' This lines the chart up with the top of the table.
             .PicCorner.Top = .gridSenko.Top
 
