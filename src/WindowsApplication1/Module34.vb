@@ -17,6 +17,7 @@ Module Module34
         ' The drive letter comes from the first character of F_myPath, so the data folders must
         ' sit at the same path on whichever drive the program runs from.
         tarDirectori = Mid(F_myPath, 1, 1) & ":\VB\NarTipsterGOLD"
+        Try
         Call ADO_dbOpen(2, Mid(F_myPath, 1, 1) & ":\VB\NarTipsterGOLD\DB\Rana.mdb", "")
         Call ADO_dbOpen(1, Mid(F_myPath, 1, 1) & ":\VB\NarTipsterGOLD\DB\NAR_data.dat", "DB_PASSWORD")
 
@@ -51,15 +52,19 @@ Module Module34
         Call calTangetuKaisyuuritu(sDate, eDate, "累計")
         WebOut = WebOut & "</TBODY></TABLE><BR>"
 
-        Dim fs As New System.IO.StreamWriter("C:\VB\NarTipsterGOLD\00回収率.html", False, System.Text.Encoding.GetEncoding("UTF-8"))
+        Dim fs As New System.IO.StreamWriter(tarDirectori & "\00回収率.html", False, System.Text.Encoding.GetEncoding("UTF-8"))
         fs.WriteLine(WebOut)
         fs.WriteLine() '改行を入れたい場合
         fs.Close()   '閉じる
         frm02Kanri.StatusLabel1.Text = "出力完了！"
         frm02Kanri.Refresh()
 
-        dbCon01.Close()
-        dbCon02.Close()
+        Finally
+        If dbRs02.State <> 0 Then dbRs02.Close()
+        If dbRs.State <> 0 Then dbRs.Close()
+        If dbCon01 IsNot Nothing AndAlso dbCon01.State <> 0 Then dbCon01.Close()
+        If dbCon02 IsNot Nothing AndAlso dbCon02.State <> 0 Then dbCon02.Close()
+        End Try
     End Sub
 
     Private Sub calTangetuKaisyuuritu(ByVal sDate As Date, ByVal eDate As Date, ByVal taisyo As String)
@@ -174,8 +179,8 @@ Module Module34
                 OnegyoUma = Replace(OnegyoUma, "umaTeki", Format(zyoUmaTeki, "###.0%"))
                 OnegyoUma = Replace(OnegyoUma, "count", Format(zyoCount, "#,###"))
                 OnegyoUma = Replace(OnegyoUma, "zyo", strZyoName(ii))
-                OnegyoUma = Replace(OnegyoUma, "tanKai", Format(zyotanKai, "###.0%"))
-                OnegyoUma = Replace(OnegyoUma, "tanTeki", Format(zyotanTeki, "###.0%"))
+                OnegyoUma = Replace(OnegyoUma, "tanKai", If(M_zyotanSo > 0, Format(zyotanKai, "###.0%"), "-"))
+                OnegyoUma = Replace(OnegyoUma, "tanTeki", If(M_zyotanSo > 0, Format(zyotanTeki, "###.0%"), "-"))
             Else
                 OnegyoUma = Replace(WebGyoMoto, "umaKai", "-")
                 OnegyoUma = Replace(OnegyoUma, "umaTeki", "-")
@@ -208,8 +213,8 @@ Module Module34
             WebOut = Replace(WebOut, "zenUmaKai", Format(zenUmaKai, "###.0%"))
             WebOut = Replace(WebOut, "zenUmaTeki", Format(zenUmaTeki, "###.0%"))
             WebOut = Replace(WebOut, "zenCount", Format(zenCount, "#,###"))
-            WebOut = Replace(WebOut, "zentanKai", Format(zentanKai, "###.0%"))
-            WebOut = Replace(WebOut, "zentanTeki", Format(zentanTeeki, "###.0%"))
+            WebOut = Replace(WebOut, "zentanKai", If(zentanSoKai > 0, Format(zentanKai, "###.0%"), "-"))
+            WebOut = Replace(WebOut, "zentanTeki", If(zentanSoKai > 0, Format(zentanTeeki, "###.0%"), "-"))
         Else
             WebOut = Replace(WebOut, "zenUmaKai", "-")
             WebOut = Replace(WebOut, "zenUmaTeki", "-")
