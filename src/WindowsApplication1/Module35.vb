@@ -13,12 +13,14 @@ Module Module35
         Dim c_month As String = Format(CInt(Mid(frm02Kanri.TextBox_kasiazyouhou_taituki.Text, 6, 2)), "#0")
         Call ADO_dbOpen(1, Mid(F_myPath, 1, 1) & ":\VB\NarTipsterGOLD\DB\motofile.mdb", "DB_PASSWORD")
 
+        Try
         Dim WebAdd As String = "http://www2.keiba.go.jp/KeibaWeb/MonthlyConveneInfo/MonthlyConveneInfoTop?k_year=" & c_year & "&k_month=" & c_month
         Call FunWebReadHtml(WebAdd, 2)
 
         For jj As Integer = 0 To UBound(strZyoName)
 
             ' Row labels are matched on their first two characters against each course name.
+            k = 0
             For ii As Integer = 1 To 25
                 If Mid(strMotoTxt(ii, 1), 1, 2) = strZyoName(jj) Then
                     k = ii
@@ -28,7 +30,7 @@ Module Module35
 
             ' Column ii holds day ii - 1. A non-empty cell means the course races that day.
             For ii As Integer = 2 To 33
-                If strMotoTxt(k, ii) <> "" Then
+                If k > 0 AndAlso strMotoTxt(k, ii) <> "" Then
                     Dim dDate As Date = c_year & "/" & c_month & "/" & ii - 1
                     strSQL = "SELECT * FROM T_KaisaiChi"
                     strSQL &= " WHERE K_date = #" & Format(dDate, "yyyy/MM/dd") & "#"
@@ -49,7 +51,10 @@ Module Module35
             Next
         Next
 
-        dbCon01.Close()
+        Finally
+            If dbRs.State <> 0 Then dbRs.Close()
+            dbCon01.Close()
+        End Try
         frm02Kanri.StatusLabel1.Text = "読込完了"
     End Sub
 
