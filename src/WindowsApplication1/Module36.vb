@@ -62,8 +62,8 @@ Module Module36
             tarJyokenMemo = "R"
         End If
 
+        rirekiSisuu = 0
         For i = 0 To lngMaxRireki
-            rirekiSisuu = 0
             If U_sisuu02(tarNo, i) = 0 Then Continue For
             If U_date(tarNo, i) >= R_date Then Continue For
             ' DateDiff counts whole days, so a race 389 days back is used and one 390 days back is
@@ -98,6 +98,8 @@ Module Module36
                 End If
             End If
         Next i
+
+        anaSisuu(tarNo) = rirekiSisuu
 
     End Sub
 
