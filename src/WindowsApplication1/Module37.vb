@@ -113,9 +113,10 @@ Module Module37
                     ' Refresh makes the label redraw while this loop blocks the form.
                     frm02Kanri.StatusLabel1.Text = Format(strYMD, "yyyy/MM/dd") & tarZyoName(zyo) & rno & "R読込み中"
                     Call frm02Kanri.Refresh()
-                    Call readWebSeiseki(strURL)
-                    Call WriteDB02()
-                    Call WriteDB04()
+                    If readWebSeiseki(strURL) Then
+                        Call WriteDB02()
+                        Call WriteDB04()
+                    End If
                 Next
             Next
 
