@@ -53,7 +53,7 @@ Module Module4
         Next
         ' If the loop runs out without Exit For, i ends at 31, and this test treats that as the
         ' heading not being found.
-        If i >= 30 Then
+        If i > 30 Then
             MessageBox.Show("開催情報を読込めません。ネットを確認してください。", "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
             frm01Kaisai.Close()
             Exit Sub
@@ -113,6 +113,7 @@ Module Module4
         Exit Sub
 L0:     On Error GoTo 0
         MsgBox("Error-convertKaisai")
+        frm01Kaisai.Close()
     End Sub
 
 
@@ -152,6 +153,7 @@ L0:     On Error GoTo 0
         Exit Sub
 L0:     On Error GoTo 0
         MsgBox("Error-ReadKaisaiZyo")
+        Throw New InvalidOperationException("Error-ReadKaisaiZyo")
     End Sub
 
 
