@@ -316,7 +316,7 @@ Module Module40
                     If selView = 3 Then
                         ' Rounded up. Example: 1 top-two finish in 3 races gives 0.333, shown as
                         ' 34%.
-                        frm00Main.gridUmaBunseki.Item(cntYoko * 2, cntTate).Value = CStr(Ceiling(umaBunseki(cntTate, cntYoko, selView) * 100)) & "%"
+                        frm00Main.gridUmaBunseki.Item(cntYoko * 2, cntTate).Value = CStr(Ceiling(Round(umaBunseki(cntTate, cntYoko, selView) * umaBunseki(cntTate, cntYoko, 2)) * 100 / umaBunseki(cntTate, cntYoko, 2))) & "%"
                         frm00Main.gridUmaBunseki.Item(cntYoko * 2 + 1, cntTate).Value = umaBunseki(cntTate, cntYoko, 2)
                     Else
                         frm00Main.gridUmaBunseki.Item(cntYoko * 2, cntTate).Value = umaBunseki(cntTate, cntYoko, selView)
@@ -372,6 +372,10 @@ Module Module40
         If IsNumeric(Mid(tarWord, InStr(tarWord, "kg") - 3, 3)) = False Then Return False
         Dim taizyu1 As Integer
         taizyu1 = CInt(Mid(tarWord, InStr(tarWord, "kg") - 3, 3))
+        ' The open-ended top label matches everything above the band below it, and the lowest
+        ' label matches everything up to its value.
+        If tarWord.EndsWith("～") Then Return U_taizyu(tarNo, RirekiNo) > taizyu1 - 5 And U_taizyu(tarNo, RirekiNo) < 1000
+        If zyouken3 IsNot Nothing AndAlso tarWord = zyouken3(1) Then Return U_taizyu(tarNo, RirekiNo) <= taizyu1
         ' Matches the 5 kg range ending at the label. Example: ～480kg matches 476 to 480.
         If U_taizyu(tarNo, RirekiNo) > taizyu1 - 5 And U_taizyu(tarNo, RirekiNo) <= taizyu1 Then Return True
         Exit Function
