@@ -39,7 +39,7 @@ Module Module5
 
         Exit Function
 L1:
-        ADO_dbOpen = True
+        ADO_dbOpen = False
         MsgBox("dataファイルが開けません")
     End Function
     Public Function F_myPath() As String
