@@ -122,11 +122,18 @@ Module Module6
         If IO.File.Exists(strExist) = True Then
             booKako = True
             ADO_dbOpen(1, strExist, "YOUR_DB_PASSWORD")
-            strSql = "SELECT * FROM Version"
-            rs.Open(strSql, dbCon01, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
-            datKakoVersion = CDate(rs.Fields("date").Value)
-            rs.Close()
-            dbCon01.Close()
+            If dbCon01 Is Nothing OrElse dbCon01.State <> ADODB.ObjectStateEnum.adStateOpen Then
+                booKako = False
+                Exit Sub
+            End If
+            Try
+                strSql = "SELECT * FROM Version"
+                rs.Open(strSql, dbCon01, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
+                datKakoVersion = CDate(rs.Fields("date").Value)
+            Finally
+                If rs.State <> ADODB.ObjectStateEnum.adStateClosed Then rs.Close()
+                If dbCon01.State <> ADODB.ObjectStateEnum.adStateClosed Then dbCon01.Close()
+            End Try
         Else
             booKako = False
         End If
