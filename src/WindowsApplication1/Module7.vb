@@ -284,8 +284,9 @@ Module Module7
         Dim t02 As Integer
         ' Each pass looks for the next "horseNum" past the last hit (+100). When none is found
         ' tmpI becomes 100, and the count is one less than the hits found: 10 hits end on pass 11,
-        ' giving 9 runners. If all 18 passes hit, R_tousuu keeps its previous value.
-        For t02 = 1 To 18
+        ' giving 9 runners. If all 19 passes hit, R_tousuu is 18.
+        R_tousuu = 18
+        For t02 = 1 To 19
             tmpI = InStr(tmpI, strHtml, "horseNum") + 100
             If tmpI < 101 Then
                 R_tousuu = t02 - 2
