@@ -62,7 +62,7 @@ ErrBuy01:
         tarDate = R_date.AddDays(-700)
         For j = 600 - F1 To 1 Step -1
             If IsDate(strMotoTxt(F1 + j, 1)) Then
-                If (strMotoTxt(F1 + j, 1) > R_date And strMotoTxt(F1 + j, 1) < tarDate) And lngRireki > 6 Then
+                If (strMotoTxt(F1 + j, 1) > R_date Or strMotoTxt(F1 + j, 1) < tarDate) And lngRireki > 6 Then
                     Exit Sub
                 Else
                     If strMotoTxt(F1 + j, 1) = R_date Then
@@ -71,8 +71,8 @@ ErrBuy01:
                         lngRireki = lngRireki + 1
                     End If
                 End If
-                ' Slots stay below lngMaxRireki.
-                If lngRireki >= lngMaxRireki Then Exit Sub
+                ' Slots stay at or below lngMaxRireki.
+                If lngRireki > lngMaxRireki Then Exit Sub
                 U_date(i, lngRireki) = CDate(strMotoTxt(F1 + j, 1))
 
 
