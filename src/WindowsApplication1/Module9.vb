@@ -27,10 +27,10 @@ Module Module9
         g.Clear(Color.White)
 
         Dim Genbun05 As Integer
-        ' The page always has 16 row slots, whatever R_tousuu is: (2100 - 30) / 16 = 129.375 per
-        ' row.
+        ' The page has at least 16 row slots, more when R_tousuu is larger: (2100 - 30) / 16 =
+        ' 129.375 per row.
         Dim sannkaku05 As Single = frm00Main.Picture3.Height - sisuuY
-        Dim gyo05 As Integer = 16
+        Dim gyo05 As Integer = Math.Max(16, R_tousuu)
         Dim zoom05 As Single = sannkaku05 / gyo05
 
         Dim myPen As New Pen(Color.Black, 1)
@@ -113,6 +113,18 @@ Module Module9
                 Else
                     returnStr(3) = ""
                 End If
+                Select Case U_baba(Genbun05, shinyuu)
+                    Case 1
+                        returnStr(0) = "良"
+                    Case 2
+                        returnStr(0) = "稍"
+                    Case 3
+                        returnStr(0) = "重"
+                    Case 4
+                        returnStr(0) = "不"
+                    Case Else
+                        returnStr(0) = ""
+                End Select
                 Dim tenkai2 = ""
                 tenkai2 = U_zyo(Genbun05, shinyuu) & " " _
                         & Format(U_date(Genbun05, shinyuu), "MM/dd") & " " _
@@ -134,7 +146,12 @@ Module Module9
         Next
 
         ' The image is attached only once every runner has been drawn.
+        g.Dispose()
+        myPen.Dispose()
+        myFont.Dispose()
+        Dim oldImg05 As Image = frm00Main.Picture3.Image
         frm00Main.Picture3.Image = img05
+        If oldImg05 IsNot Nothing Then oldImg05.Dispose()
     End Sub
 
     '印刷前段
