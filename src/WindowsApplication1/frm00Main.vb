@@ -11,6 +11,7 @@ Public Class frm00Main
             ' GetProcessesByName includes this process, so a count above 1 means another instance
             ' with the same process name is running.
             Application.Exit()
+            Exit Sub
         End If
         appFolderCheck()
         '定数セット
@@ -307,7 +308,7 @@ Public Class frm00Main
             ' end. The 2 lets the restore branch below know that a maximize happened.
             intFrmState = 2
         Else
-            If intFrmState = 2 Then
+            If intFrmState = 2 And Me.WindowState <> FormWindowState.Minimized Then
                 intFrmState = 0
                 '画面サイズ調整
                 subChengeSize()
@@ -514,6 +515,8 @@ Public Class frm00Main
                 str2 = Replace(str2, "%", "")
             End If
 
+            If str1 = "" Then str1 = "-1000"
+            If str2 = "" Then str2 = "-1000"
             e.SortResult = CInt(str1) - CInt(str2)
             e.Handled = True
 
@@ -541,6 +544,8 @@ Public Class frm00Main
                 str2 = Replace(str2, "%", "")
             End If
 
+            If str1 = "" Then str1 = "-1000"
+            If str2 = "" Then str2 = "-1000"
             e.SortResult = CInt(str1) - CInt(str2)
             e.Handled = True
 
@@ -566,6 +571,8 @@ Public Class frm00Main
                 str2 = Replace(str2, "%", "")
             End If
 
+            If str1 = "" Then str1 = "-1000"
+            If str2 = "" Then str2 = "-1000"
             e.SortResult = CInt(str1) - CInt(str2)
             e.Handled = True
 
