@@ -13,8 +13,9 @@ Public Class frm01Kaisai
         With Me.gridHonzitu
 
             ' Column 0 holds the venue, so the column index is used as the race number; a click on
-            ' column 0 gives race 0.
+            ' column 0 is ignored.
             wkNo = .CurrentCell.ColumnIndex
+            If wkNo = 0 Then Exit Sub
 
             wkZyoName = gridHonzitu.Item(0, .CurrentCell.RowIndex).Value
 
