@@ -25,7 +25,7 @@ Module modFreeItem
         ' every image name here starts with this key.
         Dim strTarDateZyo As String = Format(R_date, "yyMMdd") & F_Convert_zyocode(R_zyo)
 
-        DeleteFolder("C:\VB\NewHP\Twitter")
+        DeleteFolder("C:\VB\NewHP\free")
 
         ' If two horses share a mark, the higher horse number ends up in the slot.
         For ii As Integer = 1 To R_tousuu
@@ -251,15 +251,16 @@ Module modFreeItem
     ''' </summary>
     Private Sub outForm01MainToJpeg(strFileName As String)
         Dim varImage As New Bitmap(frm00Main.Width, frm00Main.Height)
+        Try
+            'フォームをバッファに書く
+            frm00Main.DrawToBitmap(varImage, New Rectangle(0, 0, frm00Main.Width, frm00Main.Height))
 
-        'フォームをバッファに書く
-        frm00Main.DrawToBitmap(varImage, New Rectangle(0, 0, frm00Main.Width, frm00Main.Height))
-
-        'JPEGで保存する
-        varImage.Save(strFileName & ".jpg", ImageFormat.Jpeg)
-
-        'リソースを解放する
-        varImage.Dispose()
+            'JPEGで保存する
+            varImage.Save(strFileName & ".jpg", ImageFormat.Jpeg)
+        Finally
+            'リソースを解放する
+            varImage.Dispose()
+        End Try
     End Sub
     ''' <summary>指定したフォルダ内のファイルを削除する</summary>
     ''' <param name="astrDesFolderName">削除するファイルがあるフォルダ名</param>
