@@ -27,6 +27,7 @@ Module moduleKanri
         ADO_dbOpen(2, F_appPath() & "\RaceResult.dat", "DB_PASSWORD_PLACEHOLDER")
 
 
+        Try
         sq = "SELECT * FROM T_Useiseki ORDER BY R_code"
         pharm.Open(sq, dbCon01, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
 
@@ -42,7 +43,7 @@ Module moduleKanri
             ' row.
             If PharmRowCount Mod 100 = 0 Then frm02Kanri.Refresh()
 
-            Dim strslip As String = CStr(pharm.Fields("R_code").Value)
+            Dim strslip As String = If(IsDBNull(pharm.Fields("R_code").Value), "", CStr(pharm.Fields("R_code").Value))
             strslip = Trim(strslip)
             ' Codes starting with full-width "Ｊ" are not copied here.
             If Mid(strslip, 1, 1) = "Ｊ" Then
@@ -68,8 +69,9 @@ Module moduleKanri
                             pharmData.AddNew()
                             pharmData.Fields("R_code").Value = strslip
                             pharmData.Fields("R_date").Value = R_date
-                            ' R_zyo is written from the shared variable as it stands; this method
-                            ' does not set it.
+                            ' R_zyo is set from the first two characters of the current code
+                            ' before it is written.
+                            R_zyo = Mid(strslip, 1, 2)
                             pharmData.Fields("R_zyo").Value = R_zyo
                             pharmData.Fields("U_no").Value = pharm.Fields("U_no").Value
                             pharmData.Fields("U_waku").Value = pharm.Fields("U_waku").Value
@@ -106,9 +108,12 @@ Module moduleKanri
             pharm.MoveNext()
         Loop
 
-        pharm.Close()
+        Finally
+        If pharmData.State <> ObjectStateEnum.adStateClosed Then pharmData.Close()
+        If pharm.State <> ObjectStateEnum.adStateClosed Then pharm.Close()
         dbCon01.Close()
         dbCon02.Close()
+        End Try
     End Sub
 
     ''' <summary>
