@@ -528,6 +528,8 @@ ErrorHandle:
             frm00Main.gridOdds(0, j).Value = U_waku(j, 0)
             frm00Main.gridOdds(0, j).Style.Alignment = DataGridViewContentAlignment.MiddleCenter
             ' Gate 1 keeps the default white. A value outside 1 to 8 also stays uncoloured.
+            frm00Main.gridOdds(0, j).Style.BackColor = Color.Empty
+            frm00Main.gridOdds(0, j).Style.ForeColor = Color.Empty
             Select Case U_waku(j, 0)
                 Case 1
 
@@ -555,8 +557,7 @@ ErrorHandle:
             frm00Main.gridOdds(2, j).Style.Alignment = DataGridViewContentAlignment.MiddleCenter
             frm00Main.gridOdds(2, j).Style.WrapMode = DataGridViewTriState.False
             frm00Main.gridOdds(3, j).Value = U_name(j)
-            frm00Main.gridOdds(3, j).Style.Font = New System.Drawing.Font("MSゴシック", 7, FontStyle.Bold)
-            frm00Main.gridOdds(3, j).Style.Font = New System.Drawing.Font("MSゴシック", 7, FontStyle.Underline)
+            frm00Main.gridOdds(3, j).Style.Font = New System.Drawing.Font("MSゴシック", 7, FontStyle.Bold Or FontStyle.Underline)
             frm00Main.gridOdds(3, j).Style.ForeColor = Color.Blue
             frm00Main.gridOdds(3, j).Style.WrapMode = DataGridViewTriState.False
             frm00Main.gridOdds(4, j).Value = Format(OddsTan(j), "###.0")
