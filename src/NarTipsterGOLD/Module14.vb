@@ -158,6 +158,8 @@ Module Module14
             '枠番・馬番
             frm00Main.gridBunseki(0, i - 1).Value = U_waku(i, 0)
             frm00Main.gridBunseki(0, i - 1).Style.Alignment = DataGridViewContentAlignment.MiddleCenter
+            frm00Main.gridBunseki(0, i - 1).Style.BackColor = Color.Empty
+            frm00Main.gridBunseki(0, i - 1).Style.ForeColor = Color.Empty
             Select Case U_waku(i, 0)
                 Case 1
                 Case 2 '黒
@@ -263,6 +265,8 @@ Module Module14
             '枠番・馬番
             frm00Main.gridBunsekiT(0, i - 1).Value = U_waku(i, 0)
             frm00Main.gridBunsekiT(0, i - 1).Style.Alignment = DataGridViewContentAlignment.MiddleCenter
+            frm00Main.gridBunsekiT(0, i - 1).Style.BackColor = Color.Empty
+            frm00Main.gridBunsekiT(0, i - 1).Style.ForeColor = Color.Empty
             Select Case U_waku(i, 0)
                 Case 1
                 Case 2 '黒
