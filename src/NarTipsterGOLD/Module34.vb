@@ -60,10 +60,10 @@ Module Module34
         frm02Kanri.Refresh()
 
         Finally
-        If dbRs02.State <> 0 Then dbRs02.Close()
-        If dbRs.State <> 0 Then dbRs.Close()
-        If dbCon01 IsNot Nothing AndAlso dbCon01.State <> 0 Then dbCon01.Close()
-        If dbCon02 IsNot Nothing AndAlso dbCon02.State <> 0 Then dbCon02.Close()
+        If dbRs02.State <> ADODB.ObjectStateEnum.adStateClosed Then dbRs02.Close()
+        If dbRs.State <> ADODB.ObjectStateEnum.adStateClosed Then dbRs.Close()
+        If dbCon01 IsNot Nothing AndAlso dbCon01.State <> ADODB.ObjectStateEnum.adStateClosed Then dbCon01.Close()
+        If dbCon02 IsNot Nothing AndAlso dbCon02.State <> ADODB.ObjectStateEnum.adStateClosed Then dbCon02.Close()
         End Try
     End Sub
 
