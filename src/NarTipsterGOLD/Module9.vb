@@ -193,18 +193,7 @@ Module Module9
                 Else
                     barei(2) = ""
                 End If
-                Select Case U_baba(u, w)
-                    Case 1
-                        barei(0) = "良"
-                    Case 2
-                        barei(0) = "稍"
-                    Case 3
-                        barei(0) = "重"
-                    Case 4
-                        barei(0) = "不"
-                    Case Else
-                        barei(0) = ""
-                End Select
+                barei(0) = F_Convert_baba02(U_baba(u, w))
                 '芝ダート
                 If U_siba(u, w) = 1 Then
                     barei(3) = "芝"
