@@ -173,7 +173,7 @@ Module Module6
         wc = New System.Net.WebClient()
         Try
             'ダウンロード
-            wc.DownloadFile(F_siteUrl("http://files.update-site.example/nar/GoldVersionUp.exe"), F_appPath() & "\GoldVersionUp.exe")
+            wc.DownloadFile(F_siteUrl("https://files.update-site.example/nar/GoldVersionUp.exe"), F_appPath() & "\GoldVersionUp.exe")
             'ダウンロードしたファイルを保存する
             wc.Dispose()
         Catch ex As Exception
