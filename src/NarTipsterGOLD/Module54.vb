@@ -39,11 +39,11 @@ Module Module54
             For k = 1 To 3
                 Select Case k
                     Case 1
-                        konkaiTaizyu = 10
+                        konkaiTaizyu = 1000
                     Case 2
                         konkaiTaizyu = U_taizyu(i, 1)
                     Case 3
-                        konkaiTaizyu = 1000
+                        konkaiTaizyu = 10
                 End Select
 
                 ' Reset on every pass so each k starts from zero totals. Because this sits inside

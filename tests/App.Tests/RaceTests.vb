@@ -20,6 +20,10 @@ Public Class RaceTests
                    Next
                    Assert.Equal("読込完了！", main.StatusLabel1.Text)
                    Assert.NotNull(main.Picture1.Image)
+                   ' サンプルアカ carries 470 against 467 last time, and its one earlier gain came
+                   ' with a better figure: the gain column is above 1, and it is the one used.
+                   Assert.True(tekiseiTaizyuAll(1, 1) > 1)
+                   Assert.Equal(tekiseiTaizyuAll(1, 1), tekiseiTaizyu(1))
                End Sub)
     End Sub
 
