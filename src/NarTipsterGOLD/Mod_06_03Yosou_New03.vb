@@ -14,9 +14,12 @@ Module Mod_06_03Yosou_New03
     Public Sub subYosouNew03()
 
         ' sibaDaHosei is taken off figures from the other surface; miniSisuu is the drop below the
-        ' simple average at which CONDI figures are floored.
+        ' simple average at which CONDI figures are floored; a CONDI band with fewer figures than
+        ' tarMiniCount (tarMiniCountKin5 for the widest) falls back to the next.
         sibaDaHosei = 15
         miniSisuu = 15
+        tarMiniCount = 1
+        tarMiniCountKin5 = 1
 
         '上がり補正済指数算出
         pCalAgariHoseiSisuu()

@@ -24,6 +24,12 @@ Public Class RaceTests
                    ' with a better figure: the gain column is above 1, and it is the one used.
                    Assert.True(tekiseiTaizyuAll(1, 1) > 1)
                    Assert.Equal(tekiseiTaizyuAll(1, 1), tekiseiTaizyu(1))
+                   ' At 1300 m, a distance none of them ran, the wider bands still give a yearly ability.
+                   R_kyori = 1300
+                   subYosouNew03()
+                   For i = 1 To R_tousuu
+                       Assert.NotEqual(0.0!, nenNouryoku(i, 0))
+                   Next
                End Sub)
     End Sub
 
