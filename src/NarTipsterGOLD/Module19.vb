@@ -78,9 +78,10 @@ Module Module19
         'おまじない
         printing_left = e.MarginBounds.Left
         printing_top = e.MarginBounds.Top
-        ' Each cell is a quarter of the margin area; a width of 1000 gives 250.
+        ' Each cell is a quarter of the margin area; a width of 1000 gives 250. More than 16
+        ' horses take a fifth row.
         printing_width = e.MarginBounds.Width / 4
-        printing_height = e.MarginBounds.Height / 4
+        printing_height = e.MarginBounds.Height / If(R_tousuu > 16, 5, 4)
 
         'フォントの設定
         printFont = New Font("MS UI Gothic", 6)
@@ -94,7 +95,6 @@ Module Module19
 
             ' drawGraph redraws Picture1 for horse i, so its image must be taken after this call.
             drawGraph(i)
-            ' The grid has 16 cells. Later values of i keep the last position set.
             Select Case i
                 Case 1, 2, 3, 4
                     printing_left = e.MarginBounds.Left + printing_width * (i - 1)
@@ -108,6 +108,9 @@ Module Module19
                 Case 13, 14, 15, 16
                     printing_left = e.MarginBounds.Left + printing_width * (i - 13)
                     printing_top = e.MarginBounds.Top + printing_height * 3 + Row
+                Case 17, 18, 19, 20
+                    printing_left = e.MarginBounds.Left + printing_width * (i - 17)
+                    printing_top = e.MarginBounds.Top + printing_height * 4 + Row
             End Select
 
             taPict = frm00Main.Picture1.Image

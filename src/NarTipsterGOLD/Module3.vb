@@ -115,7 +115,8 @@ Module Module3
     '-----------------------------------------------------------------------------------------------------
     Public Sub drawAllGraph()
 
-        ' The 16-race sheet is 3000 by 2100 pixels, a 4 by 4 grid under the 30 pixel header.
+        ' The 16-race sheet is 3000 by 2100 pixels, a 4 by 4 grid (4 by 5 for more than 16) under
+        ' the 30 pixel header.
         frm00Main.PictureGraphAll.Width = 3000
         frm00Main.PictureGraphAll.Height = frm00Main.PictureGraphAll.Width * 0.7
 
@@ -134,7 +135,7 @@ Module Module3
         hy = 0
         ' Each cell is 750 by 518 pixels ((2100 - 30) / 4 = 517.5, rounded to even).
         r = frm00Main.PictureGraphAll.Width / 4
-        gh = (frm00Main.PictureGraphAll.Height - textY) / 4
+        gh = (frm00Main.PictureGraphAll.Height - textY) / If(R_tousuu > 16, 5, 4)
 
         '
         ' 一行目を書く
@@ -167,6 +168,9 @@ Module Module3
                 Case 13, 14, 15, 16
                     hx = r * (i - 13)
                     hy = (gh * 3) + textY
+                Case 17, 18, 19, 20
+                    hx = r * (i - 17)
+                    hy = (gh * 4) + textY
 
             End Select
 

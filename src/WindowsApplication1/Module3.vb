@@ -10,8 +10,8 @@ Module Module3
         Dim U As Integer
         Dim font As Font
 
-        ' The fixed 3000 x 2100 canvas is split into a 4 x 4 grid, so at most 16 horses get their
-        ' own slot.
+        ' The fixed 3000 x 2100 canvas is split into a 4 x 4 grid, or 4 x 5 for more than 16
+        ' horses, so every horse gets its own slot.
         frm00Main.PictureGraphAll.Width = 3000
         frm00Main.PictureGraphAll.Height = frm00Main.PictureGraphAll.Width * 0.7
 
@@ -33,7 +33,7 @@ Module Module3
         '第一四半分幅の設定
         graphWidth = frm00Main.PictureGraphAll.Width / 4
         ' Each slot is 3000 / 4 = 750 wide and (2100 - 30) / 4 = 517.5, stored as 518, high.
-        graphHeight = (frm00Main.PictureGraphAll.Height - sizeY) / 4
+        graphHeight = (frm00Main.PictureGraphAll.Height - sizeY) / If(R_tousuu > 16, 5, 4)
 
         font = New Font("MS UI Gothic", 14)
         '全馬データの描画
@@ -46,7 +46,6 @@ Module Module3
             Call drawGraph(U)
             'ずらす幅の設定
             Select Case U
-                ' Any U above 16 matches no case and is drawn over the previous horse's slot.
                 Case 1, 2, 3, 4
                     gdx = graphWidth * (U - 1)
                     gdy = sizeY
@@ -59,6 +58,9 @@ Module Module3
                 Case 13, 14, 15, 16
                     gdx = graphWidth * (U - 13)
                     gdy = graphHeight * 3 + sizeY
+                Case 17, 18, 19, 20
+                    gdx = graphWidth * (U - 17)
+                    gdy = graphHeight * 4 + sizeY
             End Select
             g.DrawImage(frm00Main.Picture1.Image, gdx, gdy, graphWidth, graphHeight)
         Next
