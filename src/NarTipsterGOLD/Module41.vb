@@ -2,9 +2,8 @@ Imports ADODB
 Namespace NarTipsterGOLD
 Module Module41
     ''' <summary>
-    ''' Slots 1 to 5 hold the horse number for ◎ ○ ▲ △ × in that order; slot 0 is unused. The array
-    ''' is module-level and never cleared, so a mark nobody carries in this race keeps the number
-    ''' from an earlier call, or 0.
+    ''' Slots 1 to 5 hold the horse number for ◎ ○ ▲ △ × in that order; slot 0 is unused. Each
+    ''' routine clears the slots it fills, so a mark nobody carries in this race gives 0.
     ''' </summary>
     Dim UnoRank(5) As Integer
     ''' <summary>
@@ -63,6 +62,7 @@ Module Module41
         System.IO.Directory.CreateDirectory("C:\VB\Shop\TwitterZenba")
 
         ' 予想印・番号のランクを求める
+        Array.Clear(UnoRank, 1, 5)
         For UnoTozyoNo = 1 To R_tousuu
             Select Case sirusi(UnoTozyoNo)
                 Case "◎" : UnoRank(1) = UnoTozyoNo
@@ -205,7 +205,7 @@ Module Module41
         txtZen = Replace(txtZen, "hyoudai", "")
 
         For i = 1 To 5
-            ' If no horse carries mark i, UnoRank(i) is 0 or left over, and slot 0 of sirusi and
+            ' If no horse carries mark i, UnoRank(i) is 0, and slot 0 of sirusi and
             ' anaSisuuLast is read. "##" rounds the index to a whole number and shows 0 as empty
             ' text.
             txtZen = Replace(txtZen, "zyoUma" & i, sirusi(UnoRank(i)) & UnoRank(i) & "番")

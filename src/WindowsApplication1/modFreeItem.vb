@@ -9,9 +9,8 @@ Imports System.IO
 
 Namespace WindowsApplication1
 ''' <summary>
-''' Slots 1 to 4 hold the horse numbers marked ◎, ○, ▲ and △, and slot 0 is never set. The array
-''' lives at module level, so a mark that no horse carries keeps the number from an earlier call, or
-''' 0.
+''' Slots 1 to 4 hold the horse numbers marked ◎, ○, ▲ and △, and slot 0 is never set. They are
+''' cleared on each call, so a mark that no horse carries leaves 0.
 ''' </summary>
 Module modFreeItem
     Private UnoRank(5) As Integer
@@ -28,6 +27,7 @@ Module modFreeItem
         DeleteFolder("C:\VB\NewHP\free")
 
         ' If two horses share a mark, the higher horse number ends up in the slot.
+        Array.Clear(UnoRank, 1, 4)
         For ii As Integer = 1 To R_tousuu
             Select Case sirusi(ii)
                 Case "◎"
