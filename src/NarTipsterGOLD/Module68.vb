@@ -1208,7 +1208,7 @@ Module Module68
         strText = Replace(strText, "Aランク", strRank & "")
         strMaruBatu = frm02Kanri.txtInstHyoudai.Text
 
-        strText = Replace(strText, "読売レディース杯", strRname)
+        strText = Replace(strText, "読売レディース杯", R_name)
 
         '■note　JRA投稿URL反映
         If R_zyoJRA = True Then
