@@ -145,11 +145,12 @@ Partial Class frm00Main
                     strDashisi = strDashisi + CStr(U_waku(i, 0))
                     strDashisi = strDashisi + "," + CStr(i)
                     strDashisi = strDashisi + "," + U_name(i)
-                    ' Only non-zero indices are written, so a row can have fewer values than
-                    ' another and the columns after the name need not line up.
+                    ' Each of indices 1 to 50 has its own column after the name; a zero index
+                    ' leaves its column empty, so the columns line up between rows.
                     For l = 1 To 50
+                        strDashisi = strDashisi + ","
                         ' Rounds halves away from zero: 72.5 becomes 73 and -72.5 becomes -73.
-                        If U_sisuu(i, l) <> 0 Then strDashisi = strDashisi + "," + CStr(Math.Round(U_sisuu(i, l), 0, MidpointRounding.AwayFromZero))
+                        If U_sisuu(i, l) <> 0 Then strDashisi = strDashisi + CStr(Math.Round(U_sisuu(i, l), 0, MidpointRounding.AwayFromZero))
                     Next
                     strDashisi = strDashisi + vbCrLf
                 End If

@@ -396,9 +396,8 @@ Public Class frm00Main
             strcsv += ",馬名"
             strcsv += vbCrLf
             ' Exports horses 1 to 16, and slots with an empty name are skipped. The header names
-            ' only three columns. After the name, only non-zero indices 1 to 50 are written, so
-            ' rows can have different lengths and a column does not always hold the same index
-            ' number.
+            ' only three columns. After the name, indices 1 to 50 each have their own column, left
+            ' empty for a zero index.
             For lngLoopU = 1 To 16
                 If U_name(lngLoopU) <> "" Then
                     strcsv &= U_waku(lngLoopU, 0)
@@ -407,10 +406,11 @@ Public Class frm00Main
                     strcsv += "," & U_name(lngLoopU)
 
                     For intLoopV = 1 To 50
+                        strcsv += ","
                         If U_sisuu(lngLoopU, intLoopV) <> 0 Then
                             ' Rounds half away from zero, so 72.5 becomes 73 and -72.5 becomes
                             ' -73.
-                            strcsv += "," & Math.Round(U_sisuu(lngLoopU, intLoopV), 0, MidpointRounding.AwayFromZero)
+                            strcsv &= Math.Round(U_sisuu(lngLoopU, intLoopV), 0, MidpointRounding.AwayFromZero)
                         End If
                     Next
 

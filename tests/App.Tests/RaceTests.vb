@@ -95,6 +95,8 @@ Public Class CsvTests
         Assert.Equal(6, lines.Length)
         Assert.StartsWith("1,1,サンプルアカ,", lines(1))
         Assert.StartsWith("5,5,サンプルシロ,", lines(5))
-        Assert.Equal(3 + 3, lines(1).Split(","c).Length)
+        ' Each of the 50 indices has its own column, empty where the horse has no index.
+        Assert.All(lines.Skip(1), Sub(l) Assert.Equal(3 + 50, l.Split(","c).Length))
+        Assert.Equal("", lines(1).Split(","c)(3 + 3))
     End Sub
 End Class
