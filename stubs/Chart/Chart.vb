@@ -122,7 +122,8 @@ Namespace System.Windows.Forms.DataVisualization.Charting
                          Return New PointF(c.X + k * CSng(Math.Cos(a)), c.Y + k * CSng(Math.Sin(a)))
                      End Function
             Dim stepY = If(ax.Interval > 0, ax.Interval, (hi - lo) / 4)
-            Using gridPen As New Pen(ax.MajorGrid.LineColor, 1), f As Font = If(ChartAreas(0).AxisX.LabelStyle.Font, Font)
+            Dim f As Font = If(ChartAreas(0).AxisX.LabelStyle.Font, Font)
+            Using gridPen As New Pen(ax.MajorGrid.LineColor, 1)
                 For v = lo + stepY To hi + stepY / 2 Step stepY
                     g.DrawPolygon(gridPen, Enumerable.Range(0, n).Select(Function(i) at(i, v)).ToArray())
                 Next
